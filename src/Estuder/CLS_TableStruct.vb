@@ -1,4 +1,4 @@
-Imports LORVAVEX.EVRERA.Data.GeneralTables
+Imports LORVAVEX.PROCNASA.Data.GeneralTables
 Imports System.Windows.Forms
 
 Namespace Estuder
@@ -675,7 +675,6 @@ Public Class CLS_TableStruct
             dr.DefaultValue = String.Empty
             dr.AllowNull = False
             dr.IsIdentity = False
-            dr("") = False
             dr.InitializeQuery = ""
             dtFelhasznalo.Rows.Add(dr)
 
@@ -890,7 +889,6 @@ Public Class CLS_TableStruct
             dr.DefaultValue = String.Empty
             dr.AllowNull = False
             dr.IsIdentity = False
-            dr("") = False
             dr.InitializeQuery = ""
             dtCimtML.Rows.Add(dr)
 
@@ -972,7 +970,6 @@ Public Class CLS_TableStruct
             dr.DefaultValue = String.Empty
             dr.AllowNull = False
             dr.IsIdentity = False
-            dr("") = False
             dr.InitializeQuery = ""
             dtTarhelyek.Rows.Add(dr)
 
