@@ -186,14 +186,14 @@ Namespace eBook
             Try
                 If mCadena.Trim <> String.Empty AndAlso mSentenciaSql.Trim <> String.Empty AndAlso mNombre.Trim <> String.Empty Then
 
-                    sentencia1 = Mid(mCadena, 1, 4000) 'Primeros caracteres
-                    sentencia2 = Mid(mCadena, 4001, 4000) 'Segundos caracteres
-                    sentencia3 = Mid(mCadena, 8001, 4000) 'Ultimos caracteres
+                    sentencia1 = Strings.Mid(mCadena, 1, 4000) 'Primeros caracteres
+                    sentencia2 = Strings.Mid(mCadena, 4001, 4000) 'Segundos caracteres
+                    sentencia3 = Strings.Mid(mCadena, 8001, 4000) 'Ultimos caracteres
 
                     'Armar string de SQL 
-                    sentencia_sql1 = Mid(mSentenciaSql, 1, 4000) 'Primeros caracteres
-                    sentencia_sql2 = Mid(mSentenciaSql, 4001, 4000) 'Segundos caracteres
-                    sentencia_sql3 = Mid(mSentenciaSql, 8001, 4000) 'Ultimos caracteres
+                    sentencia_sql1 = Strings.Mid(mSentenciaSql, 1, 4000) 'Primeros caracteres
+                    sentencia_sql2 = Strings.Mid(mSentenciaSql, 4001, 4000) 'Segundos caracteres
+                    sentencia_sql3 = Strings.Mid(mSentenciaSql, 8001, 4000) 'Ultimos caracteres
 
                     Return SqlHelper.ExecuteScalar(
                         "usp_RPT_CAT_REP_Insert '" & sqlEscape(mNombre) _
@@ -222,14 +222,14 @@ Namespace eBook
 
             Try
                 If mCadena.Trim <> String.Empty AndAlso mSentenciaSql.Trim <> String.Empty AndAlso mNombre.Trim <> String.Empty Then
-                    sentencia1 = Mid(mCadena, 1, 4000) 'Primeros caracteres
-                    sentencia2 = Mid(mCadena, 4001, 4000) 'Segundos caracteres
-                    sentencia3 = Mid(mCadena, 8001, 4000) 'Ultimos caracteres
+                    sentencia1 = Strings.Mid(mCadena, 1, 4000) 'Primeros caracteres
+                    sentencia2 = Strings.Mid(mCadena, 4001, 4000) 'Segundos caracteres
+                    sentencia3 = Strings.Mid(mCadena, 8001, 4000) 'Ultimos caracteres
 
                     'Armar string de SQL 
-                    sentencia_sql1 = Mid(mSentenciaSql, 1, 4000) 'Primeros caracteres
-                    sentencia_sql2 = Mid(mSentenciaSql, 4001, 4000) 'Segundos caracteres
-                    sentencia_sql3 = Mid(mSentenciaSql, 8001, 4000) 'Ultimos caracteres
+                    sentencia_sql1 = Strings.Mid(mSentenciaSql, 1, 4000) 'Primeros caracteres
+                    sentencia_sql2 = Strings.Mid(mSentenciaSql, 4001, 4000) 'Segundos caracteres
+                    sentencia_sql3 = Strings.Mid(mSentenciaSql, 8001, 4000) 'Ultimos caracteres
 
                     Return SqlHelper.ExecuteScalar("usp_RPT_CAT_REP_Update '" & sqlEscape(sentencia1) & "',@cadena_formula_2='" & sqlEscape(sentencia2) & "',@cadena_formula_3='" & sqlEscape(sentencia3) _
                                                    & "',@basico='" & sqlEscape(sentencia_sql1) _

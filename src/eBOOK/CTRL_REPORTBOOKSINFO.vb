@@ -25,7 +25,7 @@ Public Class CTRL_REPORTBOOKSINFO
         Me.dtBooks = New System.Data.DataTable
         Me.dtBooks.Columns.Add("Nro_Book_Ctrl", GetType(System.Int32))
         Me.dtBooks.Columns.Add("Name_Book_Ctrl", GetType(System.String))
-        Me.dtBooks.Columns.Add("objBloque", GetType(CoreFoundation.CLS_BLOQUE))
+        Me.dtBooks.Columns.Add("objBloque", GetType(eBook.CLS_BLOQUE))
         Me.dtBooks.Columns.Add("modBook", GetType(Boolean))
     End Sub
 #End Region
@@ -66,7 +66,7 @@ Public Class CTRL_REPORTBOOKSINFO
     ''' </summary>
     Public Sub addControl()
         Try
-            Dim dtBloque As CoreFoundation.CLS_BLOQUE
+            Dim dtBloque As eBook.CLS_BLOQUE
             Dim strNroBloque As String
             Me.Cursor = Cursors.WaitCursor
             Me.txtBooksInfo.Text = String.Empty
@@ -81,7 +81,7 @@ Public Class CTRL_REPORTBOOKSINFO
                                     AndAlso Mid(strNroBloque, 6).Trim <> String.Empty _
                                     AndAlso IsNumeric(Mid(strNroBloque, 6)) Then
                                 Dim block As Integer = CType(Mid(strNroBloque.Trim, 6), Integer)
-                                dtBloque = New CoreFoundation.CLS_BLOQUE(block)
+                                dtBloque = New eBook.CLS_BLOQUE(block)
                                 ' Each NB entry overwrites the label, so the last one is shown.
                                 ' Every one still gets a row.
                                 Me.lblChangeBook.Text = dtBloque.getDetailDescription
@@ -102,7 +102,7 @@ Public Class CTRL_REPORTBOOKSINFO
                                         ' Empty or non-numeric parts are skipped without notice.
                                         If Not strNroMod Is Nothing AndAlso strNroMod.Trim <> String.Empty AndAlso IsNumeric(strNroMod) Then
                                             Dim intNroMod As Integer = CType(strNroMod, Integer)
-                                            dtBloque = New CoreFoundation.CLS_BLOQUE(intNroMod)
+                                            dtBloque = New eBook.CLS_BLOQUE(intNroMod)
                                             ' A ", " is left after the last block.
                                             Me.txtBooksInfo.Text += dtBloque.getDetailDescription + ", "
                                             Dim dr As System.Data.DataRow
@@ -150,9 +150,9 @@ Public Class CTRL_REPORTBOOKSINFO
                 If Not dr("objBloque") Is Nothing Then
                     ' When several rows are marked modBook, the label shows the last one.
                     If dr("modBook") = True Then
-                        Me.lblChangeBook.Text = CType(dr("objBloque"), CoreFoundation.CLS_BLOQUE).getDetailDescription
+                        Me.lblChangeBook.Text = CType(dr("objBloque"), eBook.CLS_BLOQUE).getDetailDescription
                     Else
-                        Me.txtBooksInfo.Text += CType(dr("objBloque"), CoreFoundation.CLS_BLOQUE).getDetailDescription + ", "
+                        Me.txtBooksInfo.Text += CType(dr("objBloque"), eBook.CLS_BLOQUE).getDetailDescription + ", "
                     End If
                 End If
             Next

@@ -1,6 +1,6 @@
 Imports System.Windows.Forms
 Imports LORVAVEX.PROCNASA.DataAccess
-Imports LORVAVEX.PROCNASA.[GLOBAL].CONFIG
+Imports LORVAVEX.PROCNASA.[GLOBAL].CLS_CONFIG
 
 Namespace eBook
 

@@ -81,8 +81,8 @@ Public Class CLS_ScheduleAppointmentInfo
     ''' Read from the global login when each instance is built, so it must be set first; Supervisor
     ''' takes the same login.
     ''' </summary>
-    Public Property AssignedUser As String = LORVAVEX.EVRERA.GLOBAL.gUsuario.Login
-    Public Property Supervisor As String = LORVAVEX.EVRERA.GLOBAL.gUsuario.Login
+    Public Property AssignedUser As String = LORVAVEX.PROCNASA.GLOBAL.gUsuario.Login
+    Public Property Supervisor As String = LORVAVEX.PROCNASA.GLOBAL.gUsuario.Login
     Public Property Help1 As String = String.Empty
     Public Property HelpId1 As Integer
     Public Property Help2 As String = String.Empty
