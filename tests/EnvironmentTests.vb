@@ -2,7 +2,6 @@ Imports LORVAVEX.MINETRA.CoreFoundation.Common.EntityObjects
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook.EntityObjects
 Imports LORVAVEX.PROCNASA.GLOBAL
 
-<Collection("Database")>
 Public Class EnvironmentTests
 
     <Fact>

@@ -1,0 +1,40 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+
+''' <summary>
+''' Drives the modal windows that a call opens: each message box is closed and its text kept;
+''' every other form is handed to the test's handler, once, when it is first seen.
+''' </summary>
+Public Class Dialogs
+    Public ReadOnly Messages As New List(Of String)
+    Private ReadOnly seen As New HashSet(Of Form)
+    Private ReadOnly handler As Action(Of Form)
+
+    Private Sub New(handler As Action(Of Form))
+        Me.handler = handler
+    End Sub
+
+    Public Shared Function Run(action As Action, Optional handler As Action(Of Form) = Nothing) As Dialogs
+        Dim d As New Dialogs(handler)
+        Using t As New Timer With {.Interval = 50}
+            AddHandler t.Tick, AddressOf d.Tick
+            t.Start()
+            action()
+        End Using
+        Return d
+    End Function
+
+    Private Sub Tick(sender As Object, e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If Not f.Visible OrElse seen.Contains(f) Then Continue For
+            seen.Add(f)
+            Dim field As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
+            If field IsNot Nothing Then
+                Messages.Add(CStr(field.GetValue(f)))
+                f.Close()
+            ElseIf handler IsNot Nothing Then
+                handler(f)
+            End If
+        Next
+    End Sub
+End Class
