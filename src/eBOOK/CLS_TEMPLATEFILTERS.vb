@@ -519,7 +519,7 @@ Namespace eBook
                                 If myDt.Rows(ii)("preguntarxfiltro") = 1 Then
                                     myDataRow = myDt.Rows(ii)
                                     myCtrl = New CTRL_SELFILTRO(
-                                        myFrmTemplateFilter.GroupBoxField,
+                                        myFrmTemplateFilter.pnlDetalle,
                                         myDataRow("nomFiltro").ToString().Trim(),
                                         myDataRow("Campo").ToString().Trim(),
                                         myDataRow("Operador").ToString().Trim(),
@@ -541,7 +541,7 @@ Namespace eBook
                             'Sets members of filter.
                             If Not IsDBNull(myDtEnc.Rows(0)("modifiedQuery")) AndAlso CBool(myDtEnc.Rows(0)("modifiedQuery")) = True Then
                                 templateString = myDtEnc.Rows(0)("FilterSelection").ToString().Trim()
-                                For Each myCtrlSelFiltro In myFrmTemplateFilter.GroupBoxField.Controls
+                                For Each myCtrlSelFiltro In myFrmTemplateFilter.pnlDetalle.Controls
                                     Select Case myCtrlSelFiltro.tipoCampo.Trim().ToUpper()
                                         Case "STRING", "NUMERIC"
                                             templateString = Replace(templateString,
@@ -574,7 +574,7 @@ Namespace eBook
                                             myCtrlSelFiltro = Nothing
                                         End If
                                         'find object
-                                        For Each myCtrl In myFrmTemplateFilter.GroupBoxField.Controls
+                                        For Each myCtrl In myFrmTemplateFilter.pnlDetalle.Controls
                                             If myCtrl.nomFiltro.Trim().ToUpper() = myDataRow("nomFiltro").ToString().Trim().ToUpper() Then
                                                 myCtrlSelFiltro = myCtrl
                                                 Exit For
@@ -675,7 +675,7 @@ Namespace eBook
                                 If myDt.Rows(ii)("preguntarxfiltro") = 1 Then
                                     myDataRow = myDt.Rows(ii)
                                     myCtrl = New CTRL_SELFILTRO(
-                                        myFrmTemplateFilter.GroupBoxField,
+                                        myFrmTemplateFilter.pnlDetalle,
                                         myDataRow("nomFiltro").ToString().Trim(),
                                         myDataRow("Campo").ToString().Trim(),
                                         myDataRow("Operador").ToString().Trim(),
@@ -697,7 +697,7 @@ Namespace eBook
                             'Sets members of filter.
                             If Not IsDBNull(myDtEnc.Rows(0)("modifiedQuery")) AndAlso CBool(myDtEnc.Rows(0)("modifiedQuery")) = True Then
                                 templateString = myDtEnc.Rows(0)("FilterSelection").ToString().Trim()
-                                For Each myCtrlSelFiltro In myFrmTemplateFilter.GroupBoxField.Controls
+                                For Each myCtrlSelFiltro In myFrmTemplateFilter.pnlDetalle.Controls
                                     Select Case myCtrlSelFiltro.tipoCampo.Trim().ToUpper()
                                         Case "STRING", "NUMERIC"
                                             templateString = Replace(templateString,
@@ -730,7 +730,7 @@ Namespace eBook
                                             myCtrlSelFiltro = Nothing
                                         End If
                                         'find object
-                                        For Each myCtrl In myFrmTemplateFilter.GroupBoxField.Controls
+                                        For Each myCtrl In myFrmTemplateFilter.pnlDetalle.Controls
                                             If myCtrl.nomFiltro.Trim().ToUpper() = myDataRow("nomFiltro").ToString().Trim().ToUpper() Then
                                                 myCtrlSelFiltro = myCtrl
                                                 Exit For

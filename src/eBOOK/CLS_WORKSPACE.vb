@@ -119,21 +119,21 @@ Public Class CLS_WORKSPACE
                             ' The saved selection text is "label operator value" per filter,
                             ' joined with " AND ". An example is "Amount > 100 AND Name = X".
                             sTagSelections &= IIf(sTagSelections = String.Empty,
-                                                  ctrl.LABEL.Text.Trim & " " & ctrl.ComboBox.Text.Trim & " " & ctrl.dtpFiltro.Value.ToShortDateString,
-                                                  " AND " & ctrl.LABEL.Text.Trim & " " & ctrl.ComboBox.Text.Trim & " " & ctrl.dtpFiltro.Value.ToShortDateString)
+                                                  ctrl.TextBox1.Text.Trim & " " & ctrl.ComboBox1.Text.Trim & " " & ctrl.dtpFiltro.Value.ToShortDateString,
+                                                  " AND " & ctrl.TextBox1.Text.Trim & " " & ctrl.ComboBox1.Text.Trim & " " & ctrl.dtpFiltro.Value.ToShortDateString)
                         ElseIf ctrl.tipoCampo = "char" OrElse ctrl.tipoCampo = "Control de Findeka" Then
                             _query = Replace(_query, ctrl.nomFiltro.Trim.ToUpper, "'" & ctrl.txtFiltro.Text.Trim.Replace("'", "''") & "'")
                             sTagSelections &= IIf(sTagSelections = String.Empty,
-                                                  ctrl.LABEL.Text.Trim & " " & ctrl.ComboBox.Text.Trim & " " & ctrl.txtFiltro.Text.Trim,
-                                                  " AND " & ctrl.LABEL.Text.Trim & " " & ctrl.ComboBox.Text.Trim & " " & ctrl.txtFiltro.Text.Trim)
+                                                  ctrl.TextBox1.Text.Trim & " " & ctrl.ComboBox1.Text.Trim & " " & ctrl.txtFiltro.Text.Trim,
+                                                  " AND " & ctrl.TextBox1.Text.Trim & " " & ctrl.ComboBox1.Text.Trim & " " & ctrl.txtFiltro.Text.Trim)
                         Else
                             Dim sValor As String = ctrl.txtFiltro.Text.Trim
                             ' Values that IsNumeric accepts go in unquoted. Anything else is
                             ' quoted, with each single quote doubled.
                             _query = Replace(_query, ctrl.nomFiltro.Trim.ToUpper, If(IsNumeric(sValor), sValor, "'" & sValor.Replace("'", "''") & "'"))
                             sTagSelections &= IIf(sTagSelections = String.Empty,
-                                                  ctrl.LABEL.Text.Trim & " " & ctrl.ComboBox.Text.Trim & " " & ctrl.txtFiltro.Text.Trim,
-                                                  " AND " & ctrl.LABEL.Text.Trim & " " & ctrl.ComboBox.Text.Trim & " " & ctrl.txtFiltro.Text.Trim)
+                                                  ctrl.TextBox1.Text.Trim & " " & ctrl.ComboBox1.Text.Trim & " " & ctrl.txtFiltro.Text.Trim,
+                                                  " AND " & ctrl.TextBox1.Text.Trim & " " & ctrl.ComboBox1.Text.Trim & " " & ctrl.txtFiltro.Text.Trim)
                         End If
                     Next
 
@@ -204,16 +204,16 @@ Public Class CLS_WORKSPACE
                         For Each ctrl In _frm.CTRL_FILTERS.pnlAreaTrabajo.Controls
                             If ctrl.tipoCampo = "Date" OrElse ctrl.tipoCampo = "DateTime" Then
                                 sTagSelections &= IIf(sTagSelections = String.Empty,
-                                                  ctrl.LABEL.Text.Trim & " " & ctrl.ComboBox.Text.Trim & " " & ctrl.dtpFiltro.Value.ToShortDateString,
-                                                  " AND " & ctrl.LABEL.Text.Trim & " " & ctrl.ComboBox.Text.Trim & " " & ctrl.dtpFiltro.Value.ToShortDateString)
+                                                  ctrl.TextBox1.Text.Trim & " " & ctrl.ComboBox1.Text.Trim & " " & ctrl.dtpFiltro.Value.ToShortDateString,
+                                                  " AND " & ctrl.TextBox1.Text.Trim & " " & ctrl.ComboBox1.Text.Trim & " " & ctrl.dtpFiltro.Value.ToShortDateString)
                             ElseIf ctrl.tipoCampo = "char" OrElse ctrl.tipoCampo = "Control de Findeka" Then
                                 sTagSelections &= IIf(sTagSelections = String.Empty,
-                                                  ctrl.LABEL.Text.Trim & " " & ctrl.ComboBox.Text.Trim & " " & ctrl.txtFiltro.Text.Trim,
-                                                  " AND " & ctrl.LABEL.Text.Trim & " " & ctrl.ComboBox.Text.Trim & " " & ctrl.txtFiltro.Text.Trim)
+                                                  ctrl.TextBox1.Text.Trim & " " & ctrl.ComboBox1.Text.Trim & " " & ctrl.txtFiltro.Text.Trim,
+                                                  " AND " & ctrl.TextBox1.Text.Trim & " " & ctrl.ComboBox1.Text.Trim & " " & ctrl.txtFiltro.Text.Trim)
                             Else
                                 sTagSelections &= IIf(sTagSelections = String.Empty,
-                                                  ctrl.LABEL.Text.Trim & " " & ctrl.ComboBox.Text.Trim & " " & ctrl.txtFiltro.Text.Trim,
-                                                  " AND " & ctrl.LABEL.Text.Trim & " " & ctrl.ComboBox.Text.Trim & " " & ctrl.txtFiltro.Text.Trim)
+                                                  ctrl.TextBox1.Text.Trim & " " & ctrl.ComboBox1.Text.Trim & " " & ctrl.txtFiltro.Text.Trim,
+                                                  " AND " & ctrl.TextBox1.Text.Trim & " " & ctrl.ComboBox1.Text.Trim & " " & ctrl.txtFiltro.Text.Trim)
                             End If
                         Next
                     End If

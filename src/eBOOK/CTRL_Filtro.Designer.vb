@@ -159,7 +159,7 @@ Partial Class CTRL_FILTRO
         'ds
         '
         Me.ds.DataSetName = "DsOperadores"
-        Me.ds.Locale = New System.Globalization.CultureInfo("es-AC")
+        Me.ds.Locale = New System.Globalization.CultureInfo("es")
         Me.ds.Tables.AddRange(New System.Data.DataTable() {Me.dtOperadores})
         '
         'CTRL_FILTRO

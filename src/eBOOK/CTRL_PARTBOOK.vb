@@ -23,9 +23,9 @@ Public Class CTRL_PARTBOOK
     End Sub
 
     Private Sub txtSeleccion_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txtSeleccion.GotFocus
-        ' The panel must sit on a frmInputRepPrompts form whose status bar has at least two
+        ' The panel must sit on a frmInputReportQuestions form whose status bar has at least two
         ' panels. Otherwise the cast or the index fails.
-        CType(p_Panel_Desc_Prompt.FindForm(), frmInputRepPrompts).stbStatusLine.Panels(1).Text = "Use F4 Para Consultar Bloques Disponibles"
+        CType(p_Panel_Desc_Prompt.FindForm(), frmInputReportQuestions).StaBar.Panels(1).Text = "Use F4 Para Consultar Bloques Disponibles"
     End Sub
 
     Private Sub txtSeleccion_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles txtSeleccion.KeyDown

@@ -137,7 +137,7 @@ Public Class CTRL_PNLBOOKPROMPTS
     End Sub
 
     Private Sub closePromptsCtrl(sender As Object, e As EventArgs) Handles cmdCancel.Click
-        CType(Me.FindForm(), frmInputReportQuestions).PNLFILTERS.Enabled = True
+        CType(Me.FindForm(), frmInputReportQuestions).pnlBooleanos.Enabled = True
     End Sub
 
     Public Sub ExecuteBookTableReplacements(InteractiveMode As Boolean)
@@ -152,7 +152,7 @@ Public Class CTRL_PNLBOOKPROMPTS
                     If InteractiveMode Then MessageBox.Show("Libros Cargados. Proceso Finalizado.")
                 End If
 
-                CType(Me.FindForm(), frmInputReportQuestions).PNLFILTERS.Enabled = True
+                CType(Me.FindForm(), frmInputReportQuestions).pnlBooleanos.Enabled = True
             End If
         Catch ex As Exception
             MessageBox.Show("Ocurrió el siguiente error inesperado: " & ex.Message)
@@ -257,10 +257,10 @@ Public Class CTRL_PNLBOOKPROMPTS
                     For seuqence = 1 To 5
                         isPromptFound = False
 
-                        For Each prmpct As CTRL_SELPROMPT In CTRL_REPPROMPT.PNLMAIN.Controls
-                            If prmpct.idCtrl = seuqence AndAlso prmpct.TXTVALUE.Text.Trim <> String.Empty Then
+                        For Each prmpct As CTRL_SELPROMPT In CTRL_REPPROMPT.Panel1.Controls
+                            If prmpct.idCtrl = seuqence AndAlso prmpct.textbox.Text.Trim <> String.Empty Then
                                 'Se encontró el Prompt
-                                strPromptValue &= getSelectedPartialName(prmpct.TXTVALUE.Text.Trim)
+                                strPromptValue &= getSelectedPartialName(prmpct.textbox.Text.Trim)
                                 isPromptFound = True
                                 Exit For
                             End If
@@ -323,10 +323,10 @@ Public Class CTRL_PNLBOOKPROMPTS
             For Each Prmpt As System.Windows.Forms.Control In Me.PNLMAIN.Controls
                 If GetType(CTRL_REPPROMPT).Equals(Prmpt.GetType) Then
                     If CType(Prmpt, CTRL_REPPROMPT).Visible Then
-                        For Each catPrmpt As CTRL_SELPROMPT In CType(Prmpt, CTRL_REPPROMPT).PNLMAIN.Controls
-                            If catPrmpt.Visible AndAlso catPrmpt.TXTVALUE.Text.Trim = String.Empty Then
+                        For Each catPrmpt As CTRL_SELPROMPT In CType(Prmpt, CTRL_REPPROMPT).Panel1.Controls
+                            If catPrmpt.Visible AndAlso catPrmpt.textbox.Text.Trim = String.Empty Then
                                 MessageBox.Show("Ingrese un valor de Inicio.", "MINETRA - Ayuda", MessageBoxButtons.OK, MessageBoxIcon.Information)
-                                catPrmpt.TXTVALUE.Focus()
+                                catPrmpt.textbox.Focus()
                                 Return False
                             End If
                         Next
@@ -340,12 +340,12 @@ Public Class CTRL_PNLBOOKPROMPTS
                     For Each prmptRel As System.Windows.Forms.Control In Me.PNLMAIN.Controls
                         If GetType(CTRL_REPPROMPT).Equals(prmptRel.GetType) Then
                             If CType(prmptRel, CTRL_REPPROMPT).CtrlPadre = CType(prmpt, CTRL_REPPROMPT).Id AndAlso CType(prmptRel, CTRL_REPPROMPT).Visible = False Then
-                                For Each par_prmpt As System.Windows.Forms.Control In CType(prmpt, CTRL_REPPROMPT).PNLMAIN.Controls
-                                    If GetType(CTRL_SELPROMPT).Equals(par_prmpt.GetType) AndAlso CType(par_prmpt, CTRL_SELPROMPT).Visible AndAlso CType(par_prmpt, CTRL_SELPROMPT).TXTVALUE.Text.Trim <> String.Empty Then
+                                For Each par_prmpt As System.Windows.Forms.Control In CType(prmpt, CTRL_REPPROMPT).Panel1.Controls
+                                    If GetType(CTRL_SELPROMPT).Equals(par_prmpt.GetType) AndAlso CType(par_prmpt, CTRL_SELPROMPT).Visible AndAlso CType(par_prmpt, CTRL_SELPROMPT).textbox.Text.Trim <> String.Empty Then
                                         'sincronizamos los Prompt's
-                                        For Each par_rel_prmpt As System.Windows.Forms.Control In CType(prmptRel, CTRL_REPPROMPT).PNLMAIN.Controls
+                                        For Each par_rel_prmpt As System.Windows.Forms.Control In CType(prmptRel, CTRL_REPPROMPT).Panel1.Controls
                                             If GetType(CTRL_SELPROMPT).Equals(par_rel_prmpt.GetType) AndAlso CType(par_rel_prmpt, CTRL_SELPROMPT).idCtrl = CType(par_prmpt, CTRL_SELPROMPT).idCtrl AndAlso CType(par_rel_prmpt, CTRL_SELPROMPT).Visible = False Then
-                                                CType(par_rel_prmpt, CTRL_SELPROMPT).TXTVALUE.Text = CType(par_prmpt, CTRL_SELPROMPT).TXTVALUE.Text
+                                                CType(par_rel_prmpt, CTRL_SELPROMPT).textbox.Text = CType(par_prmpt, CTRL_SELPROMPT).textbox.Text
                                                 Exit For
                                             End If
                                         Next
@@ -385,8 +385,8 @@ Public Class CTRL_PNLBOOKPROMPTS
                     If CType(prmpct, CTRL_REPPROMPT).Visible Then
                         strFinal = String.Empty
 
-                        For Each catPrmpt As CTRL_SELPROMPT In CType(prmpct, CTRL_REPPROMPT).PNLMAIN.Controls
-                            If catPrmpt.Visible AndAlso catPrmpt.TXTVALUE.Text.Trim <> String.Empty Then
+                        For Each catPrmpt As CTRL_SELPROMPT In CType(prmpct, CTRL_REPPROMPT).Panel1.Controls
+                            If catPrmpt.Visible AndAlso catPrmpt.textbox.Text.Trim <> String.Empty Then
                                 If catPrmpt.HELP IsNot Nothing Then
                                     'Exportamos el Prompt seleccionado a una variable
                                     Help = catPrmpt.HELP
@@ -403,11 +403,11 @@ Public Class CTRL_PNLBOOKPROMPTS
                                         'Definimos el tipo de campo que buscaremos
                                         If dtAuxPromptInfo IsNot Nothing AndAlso dtAuxPromptInfo.Columns.Count > 0 Then
                                             If GetType(String).Equals(dtAuxPromptInfo.Columns(Help.CAMPO1).DataType) OrElse GetType(DateTime).Equals(dtAuxPromptInfo.Columns(Help.CAMPO1).DataType) Then
-                                                strAuxWhere = " WHERE " & Help.CAMPO1 & " = '" & catPrmpt.TXTVALUE.Text.Trim.Replace("'", "''") & "'"
-                                            ElseIf Decimal.TryParse(catPrmpt.TXTVALUE.Text.Trim, Globalization.NumberStyles.Float Or Globalization.NumberStyles.AllowThousands, Globalization.CultureInfo.CurrentCulture, numPromptValue) Then
+                                                strAuxWhere = " WHERE " & Help.CAMPO1 & " = '" & catPrmpt.textbox.Text.Trim.Replace("'", "''") & "'"
+                                            ElseIf Decimal.TryParse(catPrmpt.textbox.Text.Trim, Globalization.NumberStyles.Float Or Globalization.NumberStyles.AllowThousands, Globalization.CultureInfo.CurrentCulture, numPromptValue) Then
                                                 strAuxWhere = " WHERE " & Help.CAMPO1 & " = " & numPromptValue.ToString(Globalization.CultureInfo.InvariantCulture) & " "
                                             Else
-                                                strAuxWhere = " WHERE " & Help.CAMPO1 & " = '" & catPrmpt.TXTVALUE.Text.Trim.Replace("'", "''") & "'"
+                                                strAuxWhere = " WHERE " & Help.CAMPO1 & " = '" & catPrmpt.textbox.Text.Trim.Replace("'", "''") & "'"
                                             End If
 
                                         End If
@@ -443,13 +443,13 @@ Public Class CTRL_PNLBOOKPROMPTS
                                     lastBookIdx += 1
                                     Select Case lastBookIdx
                                         Case 1
-                                            Me.mAditionalInfo1 = catPrmpt.TXTVALUE.Text.Trim
+                                            Me.mAditionalInfo1 = catPrmpt.textbox.Text.Trim
                                             Me.mAditionalInfo1 = Mid(selValue.Trim, 6)
                                         Case 2
-                                            Me.mAditionalInfo2 = catPrmpt.TXTVALUE.Text.Trim
+                                            Me.mAditionalInfo2 = catPrmpt.textbox.Text.Trim
                                             Me.mAditionalInfo2 = Mid(selValue.Trim, 4)
                                         Case 3
-                                            Me.mAditionalInfo3 = catPrmpt.TXTVALUE.Text.Trim
+                                            Me.mAditionalInfo3 = catPrmpt.textbox.Text.Trim
                                             Me.mAditionalInfo3 = selValue.Trim
                                     End Select
                                 End If

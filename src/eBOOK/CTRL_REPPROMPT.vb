@@ -157,7 +157,7 @@ Public Class CTRL_REPPROMPT
                             If (ch.PROMPT.Trim.ToUpper = DirectCast(sender, CTRL_SELPROMPT).PROMPT.Trim.ToUpper) Then
                                 ' The sender's text is trimmed before it is copied into each
                                 ' child's matching selector.
-                                ch.ComboBox1.Text = DirectCast(sender, CTRL_SELPROMPT).ComboBox1.Text.Trim
+                                ch.textbox.Text = DirectCast(sender, CTRL_SELPROMPT).textbox.Text.Trim
                             End If
                         Next
                     End If

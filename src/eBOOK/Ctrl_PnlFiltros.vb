@@ -97,10 +97,10 @@ Public Class CTRL_PNLFILTROS
                     Dim ctrlSelFiltro As New CTRL_SELFILTRO(Me.pnlAreaTrabajo, _
                                                     dr("Filtro").ToString.Trim, _
                                                     dr("Descripcion").ToString.Trim, _
-                                                    dr("TipoCampo").ToString.Trim, _
-                                                    dr("Campo").ToString.Trim, _
-                                                    dr("TablaAyuda").ToString.Trim, _
                                                     dr("Pregunta").ToString.Trim, _
+                                                    dr("TipoCampo").ToString.Trim, _
+                                                    dr("TablaAyuda").ToString.Trim, _
+                                                    dr("Campo").ToString.Trim, _
                                                     CType(CObj(pnlGrupos.FindForm).StatusBar, Windows.Forms.StatusBar))
                     ctrlSelFiltro.addControl()
                     intAltura = ctrlSelFiltro.Height

@@ -147,7 +147,7 @@ Public Class frmFiltros
                 Next
             ElseIf Not Variables Is Nothing Then
                 For Each dr_Fila In Variables.Rows
-                    Dim ctrFiltroSel As New CTRL_SELFILTRO(Me.pnlAreaTrabajo, dr_Fila("Nombre").ToString.Trim, dr_Fila("Descripcion").ToString.Trim, dr_Fila("Tipo").ToString.Trim, dr_Fila("Longitud").ToString.Trim, dr_Fila("Decimales").ToString.Trim, dr_Fila("Valor").ToString.Trim, Me.StatusBar1)
+                    Dim ctrFiltroSel As New CTRL_SELFILTRO(Me.pnlAreaTrabajo, dr_Fila("Nombre").ToString.Trim, dr_Fila("Descripcion").ToString.Trim, String.Empty, dr_Fila("Tipo").ToString.Trim, String.Empty, String.Empty, Me.StatusBar1)
                     ctrFiltroSel.addControl()
                     int_Alto_Ctrl_Filtro = ctrFiltroSel.Height
                 Next

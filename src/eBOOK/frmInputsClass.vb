@@ -396,7 +396,7 @@ Public Class frmInputReportQuestions
                         REM modified 11/04/2019
                         REM Ahora todos los prompts se ubican en el panel de parámetros
 
-                        For Each ctr As Control In Me.CTRL_PNLBOOKPROMPTS.pnlParameters.Controls
+                        For Each ctr As Control In Me.CTRL_PNLBOOKPROMPTS.PNLMAIN.Controls
 
                             REM buscar el control de prompt
                             If (GetType(CTRL_REPPROMPT).Equals(ctr.GetType())) Then
@@ -406,7 +406,7 @@ Public Class frmInputReportQuestions
 
                                     REM buscar los controles de prompt....
 
-                                    For Each pmt As CTRL_SELPROMPT In DirectCast(ctr, CTRL_REPPROMPT).pnlParameter.Controls
+                                    For Each pmt As CTRL_SELPROMPT In DirectCast(ctr, CTRL_REPPROMPT).Panel1.Controls
 
                                         If (pmt.Visible) Then
 
@@ -415,9 +415,9 @@ Public Class frmInputReportQuestions
                                             ' For example, with values X, Y, Z and prompts P1
                                             ' empty, P2 filled, P3 empty: P1 gets X, P3 gets Y,
                                             ' and the first empty filter gets Z.
-                                            If (pmt.txtSelection.Text.Trim = String.Empty) Then
+                                            If (pmt.textbox.Text.Trim = String.Empty) Then
 
-                                                pmt.txtSelection.Text = ArgArraList(ArgCount)
+                                                pmt.textbox.Text = ArgArraList(ArgCount)
 
                                                 REM validar si llegamos al máximo de la capa...
                                                 If (ArgCount + 1 >= ArgArraList.Count) Then
@@ -512,18 +512,18 @@ Public Class frmInputReportQuestions
 
             If (Not (Me.CTRL_PNLBOOKPROMPTS Is Nothing)) Then
 
-                For Each ctr As Control In Me.CTRL_PNLBOOKPROMPTS.pnlParameters.Controls
+                For Each ctr As Control In Me.CTRL_PNLBOOKPROMPTS.PNLMAIN.Controls
 
                     REM buscar el control de prompt
                     If (GetType(CTRL_REPPROMPT).Equals(ctr.GetType())) Then
 
                         If (DirectCast(ctr, CTRL_REPPROMPT).Visible) Then
 
-                            For Each pmt As CTRL_SELPROMPT In DirectCast(ctr, CTRL_REPPROMPT).pnlParameter.Controls
+                            For Each pmt As CTRL_SELPROMPT In DirectCast(ctr, CTRL_REPPROMPT).Panel1.Controls
 
                                 If (pmt.Visible) Then
 
-                                    If (pmt.txtSelection.Text.Trim = String.Empty) Then
+                                    If (pmt.textbox.Text.Trim = String.Empty) Then
                                         Return False
                                     End If
                                 End If
