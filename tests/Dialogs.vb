@@ -9,13 +9,16 @@ Public Class Dialogs
     Public ReadOnly Messages As New List(Of String)
     Private ReadOnly seen As New HashSet(Of Form)
     Private ReadOnly handler As Action(Of Form)
+    Private ReadOnly answer As DialogResult
 
-    Private Sub New(handler As Action(Of Form))
+    Private Sub New(handler As Action(Of Form), answer As DialogResult)
         Me.handler = handler
+        Me.answer = answer
     End Sub
 
-    Public Shared Function Run(action As Action, Optional handler As Action(Of Form) = Nothing) As Dialogs
-        Dim d As New Dialogs(handler)
+    ''' <summary>Runs the action; a message box is answered with its button for answer, or closed when answer is None.</summary>
+    Public Shared Function Run(action As Action, Optional handler As Action(Of Form) = Nothing, Optional answer As DialogResult = DialogResult.None) As Dialogs
+        Dim d As New Dialogs(handler, answer)
         Using t As New Timer With {.Interval = 50}
             AddHandler t.Tick, AddressOf d.Tick
             t.Start()
@@ -31,7 +34,7 @@ Public Class Dialogs
             Dim field As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
             If field IsNot Nothing Then
                 Messages.Add(CStr(field.GetValue(f)))
-                f.Close()
+                If answer <> DialogResult.None Then f.DialogResult = answer Else f.Close()
             ElseIf handler IsNot Nothing Then
                 handler(f)
             End If
