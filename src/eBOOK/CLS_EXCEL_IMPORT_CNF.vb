@@ -252,17 +252,17 @@ Public Class CLS_EXCEL_IMPORT_CNF
         Try
             ' All rows are joined with mySeparation into one statement text and sent in a single
             ' call. On error a message box is shown and the caller gets no signal.
-            Dim myQuery As String = "INSERT INTO EXCEL_IMPORT_CNF VALUES(" & m_bookCode & "," & m_templateCode & ",'" & sqlText(m_bookname) & "'"
+            Dim myQuery As String = "INSERT INTO EXCEL_IMPORT_CNF (BOOK_CODE,TEMPLATE_CODE,WORKSHEET_NAME,BOOK_NAME,LAST_FILE_IMPORTED,INCLUDE_COLUMN,COLUMN_NAME,COLUMN_TYPE) VALUES"
             Dim myCnt As Integer
             Dim mySeparation As String = ")" + vbCr + ",("
 
             ' The loop length comes from IncludeColumn. ColumnName and ColumnType must be at least
             ' as long, or indexing throws.
             For myCnt = 1 To Me.m_includecolumn.Length
-                myQuery += mySeparation & m_bookCode & "," & m_templateCode & ",'" & sqlText(m_worksheetname) & "','" & sqlText(m_bookname) & "','" & sqlText(m_lastFileImported) & "','" & sqlText(Me.m_includecolumn(myCnt - 1)) & "','" & sqlText(Me.m_columnName(myCnt - 1)) & "','" & sqlText(Me.m_columnType(myCnt - 1)) & "'"
+                myQuery += If(myCnt = 1, "(", mySeparation) & m_bookCode & "," & m_templateCode & ",'" & sqlText(m_worksheetname) & "','" & sqlText(m_bookname) & "','" & sqlText(m_lastFileImported) & "','" & sqlText(Me.m_includecolumn(myCnt - 1)) & "','" & sqlText(Me.m_columnName(myCnt - 1)) & "','" & sqlText(Me.m_columnType(myCnt - 1)) & "'"
             Next
 
-            SqlHelper.ExecuteNonQuery(myQuery, PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK)
+            SqlHelper.ExecuteNonQuery(myQuery & ")", PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK)
         Catch ex As Exception
             MessageBox.Show("saveConf" + ex.Message)
         End Try
@@ -299,10 +299,10 @@ Public Class CLS_EXCEL_IMPORT_CNF
 
             For idx As Integer = 1 To dt.Rows.Count
                 ' Rows written here always get -1 as the book code.
-                myQuery += mySeparation & "-1," & templateId & ",'" & sqlText(dt.Rows(idx - 1)("WORKSHEET_NAME").ToString.Trim) & "','" & sqlText(dt.Rows(idx - 1)("LAST_FILE_IMPORTED").ToString.Trim) & "','" & sqlText(dt.Rows(idx - 1)("INCLUDE_COLUMN").ToString.Trim) & "','" & sqlText(dt.Rows(idx - 1)("COLUMN_NAME").ToString.Trim) & "','" & sqlText(dt.Rows(idx - 1)("COLUMN_TYPE").ToString.Trim) & "'"
+                myQuery += If(idx = 1, "INSERT INTO EXCEL_IMPORT_CNF (BOOK_CODE,TEMPLATE_CODE,WORKSHEET_NAME,LAST_FILE_IMPORTED,INCLUDE_COLUMN,COLUMN_NAME,COLUMN_TYPE) VALUES(", mySeparation) & "-1," & templateId & ",'" & sqlText(dt.Rows(idx - 1)("WORKSHEET_NAME").ToString.Trim) & "','" & sqlText(dt.Rows(idx - 1)("LAST_FILE_IMPORTED").ToString.Trim) & "','" & sqlText(dt.Rows(idx - 1)("INCLUDE_COLUMN").ToString.Trim) & "','" & sqlText(dt.Rows(idx - 1)("COLUMN_NAME").ToString.Trim) & "','" & sqlText(dt.Rows(idx - 1)("COLUMN_TYPE").ToString.Trim) & "'"
             Next
 
-            SqlHelper.ExecuteNonQuery(myQuery, PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK)
+            SqlHelper.ExecuteNonQuery(myQuery & If(dt.Rows.Count > 0, ")", ""), PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK)
             Return 0
         Catch ex As Exception
             MessageBox.Show("replaceConfigInfo" + ex.Message)

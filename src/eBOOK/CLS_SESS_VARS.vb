@@ -111,6 +111,7 @@ Namespace eBook
 
             Try
                 SqlHelper.ExecuteNonQuery(query, ConnectionString)
+                Return True
             Catch ex As Exception
                 MessageBox.Show("Error al escribir Variable de Estación de Trabajo: " & ex.Message)
             End Try

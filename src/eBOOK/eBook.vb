@@ -321,7 +321,7 @@ Namespace eBook
         End Function
 
         ''' <summary>
-        ''' Builds one statement with a " union select" part per entry of IncludeColumn. ColumnName,
+        ''' Builds one statement with a select part per entry of IncludeColumn, joined by union. ColumnName,
         ''' ColumnType, KeyColumn and OriginalName are read at the same index, so each must hold at
         ''' least IncludeColumn.Length items. A shorter array throws, and the handler below catches
         ''' it.
@@ -329,12 +329,10 @@ Namespace eBook
         Public Sub saveConf()
             Try
                 Dim n As Integer
-                Dim stmtsql = "insert into tb_eBook_templates (BookCode, Template_Code,book_description, sheet_name,original_Name,IncludeColumn, keyColumn, targetColumn, columnType)"
-                stmtsql = stmtsql & " values (" & _bookCode & ","
-                stmtsql = stmtsql & _templateCode & ",'" & QuoteSql(_bookName) & "'"
+                Dim stmtsql = "insert into tb_eBook_templates (BookCode, Template_Code, sheet_name, book_description, file_name, IncludeColumn, targetColumn, columnType, keyColumn, original_Name)"
                 Dim union as String = " union select "
                 For n = 1 To _IncludeColumn.Length
-                    stmtsql = stmtsql & union & _bookCode & ",'"
+                    stmtsql = stmtsql & If(n = 1, " select ", union) & _bookCode & ",'"
                     stmtsql = stmtsql & _templateCode & "',"
                     stmtsql = stmtsql & "'" & QuoteSql(sheetName) & "',"
                     stmtsql = stmtsql & "'" & QuoteSql(_bookName) & "',"
@@ -343,7 +341,7 @@ Namespace eBook
                     stmtsql = stmtsql & "'" & QuoteSql(ColmName(n - 1)) & "',"
                     stmtsql = stmtsql & "'" & QuoteSql(colmType(n - 1)) & "',"
                     stmtsql = stmtsql & "'" & QuoteSql(_keyColumn(n - 1)) & "',"
-                    stmtsql = stmtsql & "'" & QuoteSql(OriginalName(n - 1)) & "')"
+                    stmtsql = stmtsql & "'" & QuoteSql(OriginalName(n - 1)) & "'"
                 Next
                 SqlHelper.ExecuteNonQuery(stmtsql, CONN_STRING_BOOK)
             Catch ex As Exception
@@ -377,7 +375,7 @@ Namespace eBook
 
                 Dim union As String = " union select "
                 For n As Integer = 1 To dt.Rows.Count
-                    stmtsql &= union & "'" & templateId & "','" & QuoteSql(dt.Rows(n - 1)("sheet_name").ToString.Trim) & "','" & QuoteSql(dt.Rows(n - 1)("file_name").ToString.Trim) & "','" & QuoteSql(dt.Rows(n - 1)("IncludeColumn").ToString.Trim) & "','" & QuoteSql(dt.Rows(n - 1)("targetColumn").ToString.Trim) & "','" & QuoteSql(dt.Rows(n - 1)("columnType").ToString.Trim) & "')"
+                    stmtsql &= If(n = 1, " select ", union) & "'" & templateId & "','" & QuoteSql(dt.Rows(n - 1)("sheet_name").ToString.Trim) & "','" & QuoteSql(dt.Rows(n - 1)("file_name").ToString.Trim) & "','" & QuoteSql(dt.Rows(n - 1)("IncludeColumn").ToString.Trim) & "','" & QuoteSql(dt.Rows(n - 1)("targetColumn").ToString.Trim) & "','" & QuoteSql(dt.Rows(n - 1)("columnType").ToString.Trim) & "'"
                 Next
 
                 SqlHelper.ExecuteNonQuery(stmtsql, CONN_STRING_BOOK)
