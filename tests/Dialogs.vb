@@ -10,6 +10,7 @@ Public Class Dialogs
     Private ReadOnly seen As New HashSet(Of Form)
     Private ReadOnly handler As Action(Of Form)
     Private ReadOnly answer As DialogResult
+    Private failure As Exception
 
     Private Sub New(handler As Action(Of Form), answer As DialogResult)
         Me.handler = handler
@@ -24,6 +25,7 @@ Public Class Dialogs
             t.Start()
             action()
         End Using
+        If d.failure IsNot Nothing Then Throw New Exception("The dialog handler failed.", d.failure)
         Return d
     End Function
 
@@ -36,7 +38,13 @@ Public Class Dialogs
                 Messages.Add(CStr(field.GetValue(f)))
                 If answer <> DialogResult.None Then f.DialogResult = answer Else f.Close()
             ElseIf handler IsNot Nothing Then
-                handler(f)
+                Try
+                    handler(f)
+                Catch ex As Exception
+                    ' A failing handler must not leave its modal form open.
+                    If failure Is Nothing Then failure = ex
+                    f.Close()
+                End Try
             End If
         Next
     End Sub

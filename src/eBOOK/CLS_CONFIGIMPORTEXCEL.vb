@@ -292,7 +292,7 @@ Public Class CLS_CONFIGIMPORTEXCEL
                                     sqlCampos = sqlCampos & IIf(sqlCampos.Trim <> String.Empty, String.Empty, "'False'")
                                 End If
                             Next
-                            SqlHelper.ExecuteNonQuery("INSERT " & ReportVarTableName & "(ReportId,ListOrder,PromptId," & Join(strBooleanToString, ",") & ") " & "Values (" & CStr(idReport) & ",'" & drKeys.Item("ListOrder") & "','" & Replace(drKeys.Item("prompt").ToString.Trim, "'", "''") & "'," & sqlCampos & ")", CONFIG.CONN_STRING_BOOK)
+                            SqlHelper.ExecuteNonQuery("INSERT " & ReportVarTableName & "(ReportId,ListOrder,PromptId," & Join(Array.FindAll(strBooleanToString, Function(c) c <> ""), ",") & ") " & "Values (" & CStr(idReport) & ",'" & drKeys.Item("ListOrder") & "','" & Replace(drKeys.Item("prompt").ToString.Trim, "'", "''") & "'," & sqlCampos & ")", CONFIG.CONN_STRING_BOOK)
                         Next
                     Else
                         MessageBox.Show("No hay configuracion para la ejecución del reporte!", "MP.BOOK", MessageBoxButtons.OK, MessageBoxIcon.Information)

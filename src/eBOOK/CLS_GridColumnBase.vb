@@ -305,7 +305,7 @@ Public Class CLS_GridColumnBase
                         ElseIf _TipoCampo.Trim.ToUpper = clsGridData.ColumnType.DOCUMENTO Then
                             _RTableType = clsGridData.ColumnType.DOCUMENTO_
                         Else
-                            _RTableType = "N"
+                            _RTableType = "'N'"
                         End If
 
                         ' The column list and the VALUES list must stay in the same order and have
@@ -468,7 +468,7 @@ Public Class CLS_GridColumnBase
                         ' the leading space in " B" is not a letter. On failure Sql stays empty
                         ' and the method returns 0.
                         If _Letra.Trim <> String.Empty AndAlso Char.IsLetter(_Letra(0)) Then
-                            Sql = "analisis: " & sqlEscape(_Nombre.Trim) & " = " & Me.ID_Plantilla & vbCrLf & vbCrLf
+                            Sql = "--analisis: " & sqlEscape(_Nombre.Trim) & " = " & Me.ID_Plantilla & vbCrLf & vbCrLf
                             Sql &= "INSERT INTO " & vbCrLf
                             Sql &= "  tblColumnas_ (" & vbCrLf
                             Sql &= "  ID_Plantilla, " & vbCrLf

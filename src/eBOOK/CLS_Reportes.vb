@@ -232,7 +232,7 @@ Namespace eBook
                     sentencia_sql3 = Strings.Mid(mSentenciaSql, 8001, 4000) 'Ultimos caracteres
 
                     Return SqlHelper.ExecuteScalar("usp_RPT_CAT_REP_Update '" & sqlEscape(sentencia1) & "',@cadena_formula_2='" & sqlEscape(sentencia2) & "',@cadena_formula_3='" & sqlEscape(sentencia3) _
-                                                   & "',@basico='" & sqlEscape(sentencia_sql1) _
+                                                   & "',@sentencia_sql_1='" & sqlEscape(sentencia_sql1) _
                                                    & "',@sentencia_sql_2='" & sqlEscape(sentencia_sql2) & "',@sentencia_sql_3='" & sqlEscape(sentencia_sql3) _
                                                    & "',@x=" & mId & "", CONFIG.CONN_STRING_BOOK)
                 End If
@@ -360,8 +360,8 @@ Namespace eBook
                             "CASE WHEN p.parameter_id=0 THEN 'ReturnValue' ELSE t.name END as param_name " &
                             "FROM sys.procedures sp " &
                             "LEFT JOIN sys.parameters p on sp.object_id=p.object_id " &
-                            "INNER JOIN sys.types t on t.system_type_id=p.system_type_id " &
-                            "WHERE sp.name='" & Replace(spName, "'", "''") & "' and t.system_type_id=t.user_type_id " &
+                            "LEFT JOIN sys.types t on t.system_type_id=p.system_type_id and t.system_type_id=t.user_type_id " &
+                            "WHERE sp.name='" & Replace(spName, "'", "''") & "' " &
                             "ORDER BY p.parameter_id"
 
                 dt = SqlHelper.ExecuteDatatable(query, CONFIG.CONN_STRING_BOOK)
@@ -374,16 +374,13 @@ Namespace eBook
                     sqlIfContent = "CREATE PROCEDURE " & spIdentifier & " "
                 End If
 
-                query = RPT_START_PROCEDURE_DELIMITER _
+                query = "--" & RPT_START_PROCEDURE_DELIMITER _
                             & "-- " & Now & vbCrLf _
-                            & "AS " _
-                            & "BEGIN " _
-                            & "SET NOCOUNT ON; " _
                             & sqlIfContent & strParams & vbCrLf _
                             & " AS " _
                             & "BEGIN SET NOCOUNT ON; " _
                             & sqlQuery & vbCrLf & vbCrLf _
-                            & RPT_END_PROCEDURE_DELIMITER
+                            & "END --" & RPT_END_PROCEDURE_DELIMITER
 
                 SqlHelper.ExecuteNonQuery(query, CONFIG.CONN_STRING_BOOK)
 

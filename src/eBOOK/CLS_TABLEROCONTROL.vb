@@ -1513,7 +1513,7 @@ Namespace eBook
                     If CLS_Excel.Save2ExcelFile(dtResults, pathXls & objTablero.Id & "_" & objTablero.NOMBRE) >= 0 Then
                         ReDim Preserve arrIds(arrIds.Length)
                         arrIds(arrIds.Length - 1) = idTablero
-                        If Not objTablero.WorkSpace.objSessWS.ActualPrompts Is Nothing AndAlso objTablero.WorkSpace.objSessWS.ActualPrompts.Trim <> String.Empty Then
+                        If Not objTablero.WorkSpace.objSessWS?.ActualPrompts Is Nothing AndAlso objTablero.WorkSpace.objSessWS.ActualPrompts.Trim <> String.Empty Then
                             dtPrompts = dtResults.Clone
                             drNew = dtPrompts.NewRow
                             drNew(0) = "Escenario :" & objTablero.WorkSpace.objSessWS.AditionalInfo1

@@ -116,7 +116,7 @@ Namespace eBook
                             If encTable.Trim() <> String.Empty AndAlso detTable.Trim() <> String.Empty Then
                                 script = "SET NOCOUNT ON; DECLARE @num_Doc INT; "
                                 script = script & "INSERT INTO [dbo].[" & encTable &
-                                "] ([userName],[num_Doc],[FilterSelection],[FilterDescription],[modifiedQuery]) VALUES('" & userName & "'," & _template_Id &
+                                "] ([userName],[template_id],[FilterSelection],[FilterDescription],[modifiedQuery]) VALUES('" & userName & "'," & _template_Id &
                                 ",'" & sqlEscape(Mid(_filterSelection, 1, 4000)) & "','" &
                                     Mid(_filterDescription, 1, 1000).Replace("'", "''") & "'," &
                                     IIf(_modifiedQuery, "1", "0") & ")" & vbNewLine & "SET @num_Doc = SCOPE_IDENTITY()" & vbNewLine
@@ -452,9 +452,9 @@ Namespace eBook
                         ReDim Preserve myFiltros(myFiltros.Length)
                         myFiltros(myFiltros.Length - 1) = New CTRL_FILTRO(
                                                                          myPanel,
-                                                                         myDataRow("FilterId").ToString().Trim(),
-                                                                         myDataRow("Campo").ToString().Trim(),
                                                                          myDataRow("nomCampo").ToString().Trim(),
+                                                                         myDataRow("Campo").ToString().Trim(),
+                                                                         myDataRow("tipoSec").ToString().Trim(),
                                                                          myDataRow("tipoCampo").ToString().Trim(),
                                                                          0,
                                                                          posY
@@ -520,12 +520,12 @@ Namespace eBook
                                     myDataRow = myDt.Rows(ii)
                                     myCtrl = New CTRL_SELFILTRO(
                                         myFrmTemplateFilter.pnlDetalle,
-                                        myDataRow("nomFiltro").ToString().Trim(),
+                                        myDataRow("FilterId").ToString().Trim(),
                                         myDataRow("Campo").ToString().Trim(),
                                         myDataRow("Operador").ToString().Trim(),
                                         myDataRow("tipoCampo").ToString().Trim(),
                                         String.Empty,
-                                        myDataRow("FilterId").ToString().Trim(),
+                                        myDataRow("nomCampo").ToString().Trim(),
                                         myFrmTemplateFilter.StaBar
                                     )
                                     myCtrl.addControl()
@@ -575,7 +575,7 @@ Namespace eBook
                                         End If
                                         'find object
                                         For Each myCtrl In myFrmTemplateFilter.pnlDetalle.Controls
-                                            If myCtrl.nomFiltro.Trim().ToUpper() = myDataRow("nomFiltro").ToString().Trim().ToUpper() Then
+                                            If myCtrl.nomFiltro.Trim().ToUpper() = myDataRow("FilterId").ToString().Trim().ToUpper() Then
                                                 myCtrlSelFiltro = myCtrl
                                                 Exit For
                                             End If
@@ -583,7 +583,7 @@ Namespace eBook
                                         If Not myCtrlSelFiltro Is Nothing Then
                                             myStrFiltro = armaFiltro(
                                                                         myDataRow("tipoCampo").ToString().Trim(),
-                                                                        myDataRow("FilterId").ToString().Trim(),
+                                                                        myDataRow("nomCampo").ToString().Trim(),
                                                                         myDataRow("Operador").ToString().Trim(),
                                                                         IIf(myCtrlSelFiltro.tipoCampo.Trim().ToUpper() = "DATE", myCtrlSelFiltro.dtpFiltro.Value.ToShortDateString(), myCtrlSelFiltro.txtFiltro.Text.Trim())
                                                                      )
@@ -594,7 +594,7 @@ Namespace eBook
                                     Else
                                         myStrFiltro = armaFiltro(
                                                                      myDataRow("tipoCampo").ToString().Trim(),
-                                                                     myDataRow("FilterId").ToString().Trim(),
+                                                                     myDataRow("nomCampo").ToString().Trim(),
                                                                      myDataRow("Operador").ToString().Trim(),
                                                                      myDataRow("Valor").ToString().Trim()
                                                                 )
@@ -615,7 +615,7 @@ Namespace eBook
                             For Each myDataRow In myDt.Rows
                                 myStrFiltro = armaFiltro(
                                                                  myDataRow("tipoCampo").ToString().Trim(),
-                                                                 myDataRow("FilterId").ToString().Trim(),
+                                                                 myDataRow("nomCampo").ToString().Trim(),
                                                                  myDataRow("Operador").ToString().Trim(),
                                                                  myDataRow("Valor").ToString().Trim()
                                                                 )
@@ -676,12 +676,12 @@ Namespace eBook
                                     myDataRow = myDt.Rows(ii)
                                     myCtrl = New CTRL_SELFILTRO(
                                         myFrmTemplateFilter.pnlDetalle,
-                                        myDataRow("nomFiltro").ToString().Trim(),
+                                        myDataRow("FilterId").ToString().Trim(),
                                         myDataRow("Campo").ToString().Trim(),
                                         myDataRow("Operador").ToString().Trim(),
                                         myDataRow("tipoCampo").ToString().Trim(),
                                         String.Empty,
-                                        myDataRow("FilterId").ToString().Trim(),
+                                        myDataRow("nomCampo").ToString().Trim(),
                                         myFrmTemplateFilter.StaBar
                                     )
                                     myCtrl.addControl()
@@ -731,7 +731,7 @@ Namespace eBook
                                         End If
                                         'find object
                                         For Each myCtrl In myFrmTemplateFilter.pnlDetalle.Controls
-                                            If myCtrl.nomFiltro.Trim().ToUpper() = myDataRow("nomFiltro").ToString().Trim().ToUpper() Then
+                                            If myCtrl.nomFiltro.Trim().ToUpper() = myDataRow("FilterId").ToString().Trim().ToUpper() Then
                                                 myCtrlSelFiltro = myCtrl
                                                 Exit For
                                             End If
@@ -739,7 +739,7 @@ Namespace eBook
                                         If Not myCtrlSelFiltro Is Nothing Then
                                             myStrFiltro = armaFiltro(
                                                                         myDataRow("tipoCampo").ToString().Trim(),
-                                                                        myDataRow("FilterId").ToString().Trim(),
+                                                                        myDataRow("nomCampo").ToString().Trim(),
                                                                         myDataRow("Operador").ToString().Trim(),
                                                                         IIf(myCtrlSelFiltro.tipoCampo.Trim().ToUpper() = "DATE", myCtrlSelFiltro.dtpFiltro.Value.ToShortDateString(), myCtrlSelFiltro.txtFiltro.Text.Trim())
                                                                      )
@@ -750,7 +750,7 @@ Namespace eBook
                                     Else
                                         myStrFiltro = armaFiltro(
                                                                      myDataRow("tipoCampo").ToString().Trim(),
-                                                                     myDataRow("FilterId").ToString().Trim(),
+                                                                     myDataRow("nomCampo").ToString().Trim(),
                                                                      myDataRow("Operador").ToString().Trim(),
                                                                      myDataRow("Valor").ToString().Trim()
                                                                 )
@@ -771,7 +771,7 @@ Namespace eBook
                             For Each myDataRow In myDt.Rows
                                 myStrFiltro = armaFiltro(
                                                                  myDataRow("tipoCampo").ToString().Trim(),
-                                                                 myDataRow("FilterId").ToString().Trim(),
+                                                                 myDataRow("nomCampo").ToString().Trim(),
                                                                  myDataRow("Operador").ToString().Trim(),
                                                                  myDataRow("Valor").ToString().Trim()
                                                                 )

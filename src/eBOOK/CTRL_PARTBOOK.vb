@@ -15,10 +15,10 @@ Public Class CTRL_PARTBOOK
 
         ' The ids are copied only when a row is given and none of the three fields is DBNull.
         ' Otherwise they stay at 0, and later code that needs them must set the properties first.
-        If Not RowPrompt Is Nothing AndAlso Not IsDBNull(RowPrompt("")) AndAlso Not IsDBNull(RowPrompt("")) AndAlso Not IsDBNull(RowPrompt("")) Then
-            p_IdPrompt = CInt(RowPrompt(""))
-            p_IdHelp = CInt(RowPrompt(""))
-            p_listOrder = CInt(RowPrompt(""))
+        If Not RowPrompt Is Nothing AndAlso Not IsDBNull(RowPrompt("ENC_ID")) AndAlso Not IsDBNull(RowPrompt("HelpId")) AndAlso Not IsDBNull(RowPrompt("ListOrder")) Then
+            p_IdPrompt = CInt(RowPrompt("ENC_ID"))
+            p_IdHelp = CInt(RowPrompt("HelpId"))
+            p_listOrder = CInt(RowPrompt("ListOrder"))
         End If
     End Sub
 

@@ -172,37 +172,37 @@ Public Class CTRL_PNLBOOKPROMPTS
             For Each ctrl As System.Windows.Forms.Control In Me.PNLMAIN.Controls
                 If GetType(CTRL_REPPROMPT).Equals(ctrl.GetType) Then
                     Dim FILTER As DataRow()
-                    FILTER = tmpDtBooks.Select("AUX_META_LINK = " & CType(ctrl, CTRL_REPPROMPT).idBook, String.Empty, DataViewRowState.CurrentRows)
+                    FILTER = tmpDtBooks.Select("Nro_Book_Ctrl = " & CType(ctrl, CTRL_REPPROMPT).idBook, String.Empty, DataViewRowState.CurrentRows)
                     If FILTER.Length > 0 Then
                         Dim bookRow As DataRow = FILTER(0)
                         'Se deberá obtener el información de nombre del libro seleccionado
-                        strPromptValUsed = Me.getPromptValueForLink(bookRow("ID_BLOQUE"), CType(ctrl, CTRL_REPPROMPT))
+                        strPromptValUsed = Me.getPromptValueForLink(bookRow("Nro_Book_Ctrl"), CType(ctrl, CTRL_REPPROMPT))
                         If strPromptValUsed.Trim <> String.Empty Then
                             'Si el control esta vació ó es el prompt donde se esta haciendo referencia (CTRL_REPPROMPT), no se realiza el cambio de tabla
                             If bookRow("IND_PARAM").ToString.Trim().ToUpper() <> Me.Name.Trim.ToUpper Then
                                 'Validamos que se haya localizado el tab_enc alterno previamente
-                                If tmpDtBooks.Select("AUX_META_FILTER = '" & strPromptValUsed.Trim & "'", String.Empty, DataViewRowState.CurrentRows).Length = 0 Then
+                                If tmpDtBooks.Select("Name_Book_Ctrl = '" & strPromptValUsed.Trim & "'", String.Empty, DataViewRowState.CurrentRows).Length = 0 Then
                                     templateBookId = CLS_BLOQUE.getBookIdFromName(strPromptValUsed)
                                     'Validamos que se haya obtenido un ID de Bloque
                                     If templateBookId > 0 Then
                                         'Validamos que sea del mismo template
-                                        If CLS_BLOQUE.getTemplateFromBook(templateBookId) = CLS_BLOQUE.getTemplateFromBook(bookRow("ID_BLOQUE")) Then
+                                        If CLS_BLOQUE.getTemplateFromBook(templateBookId) = CLS_BLOQUE.getTemplateFromBook(bookRow("Nro_Book_Ctrl")) Then
                                             Dim libroPromptSeleccionado As New CLS_BLOQUE(templateBookId)
                                             If CType(Me.FindForm, frmInputReportQuestions).CTRL_FILTERS IsNot Nothing Then
                                                 'Realizamos el Remplazo de Tabla el la seccionde Filtros del Reporte
-                                                CType(Me.FindForm, frmInputReportQuestions).CTRL_FILTERS.ModifyTable(bookRow("BLOQUE"), libroPromptSeleccionado)
+                                                CType(Me.FindForm, frmInputReportQuestions).CTRL_FILTERS.ModifyTable(bookRow("objBloque"), libroPromptSeleccionado)
                                             End If
 
                                             'Actualizamos la consulta de cargar de destino
-                                            MODQUERY = Replace(MODQUERY, CType(bookRow("BLOQUE"), CLS_BLOQUE).TAB_ENC.Trim.ToUpper, libroPromptSeleccionado.TAB_ENC.Trim.ToUpper)
+                                            MODQUERY = Replace(MODQUERY, CType(bookRow("objBloque"), CLS_BLOQUE).TAB_ENC.Trim.ToUpper, libroPromptSeleccionado.TAB_ENC.Trim.ToUpper)
 
                                             'Actualizamos la consulta de cargar origen
-                                            MODQUERY = Replace(MODQUERY, CType(bookRow("BLOQUE"), CLS_BLOQUE).TAB_DET.Trim.ToUpper, libroPromptSeleccionado.TAB_DET.Trim.ToUpper)
+                                            MODQUERY = Replace(MODQUERY, CType(bookRow("objBloque"), CLS_BLOQUE).TAB_DET.Trim.ToUpper, libroPromptSeleccionado.TAB_DET.Trim.ToUpper)
 
                                             'Agregamos el ID al arreglo de IDs para actualizar los Prompts de los demás libros
                                             listBookIdForUpdateRelatedPrompts.Add(templateBookId)
                                         Else
-                                            MessageBox.Show("El valor que selecciono en el control <" & strPromptValUsed & ">, no esta relacionado con el mismo formato que el libro seleccionado: <" & bookRow("DESCRIPCION").ToString.Trim(), "MINETRA - Ayuda", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                                            MessageBox.Show("El valor que selecciono en el control <" & strPromptValUsed & ">, no esta relacionado con el mismo formato que el libro seleccionado: <" & bookRow("Name_Book_Ctrl").ToString.Trim(), "MINETRA - Ayuda", MessageBoxButtons.OK, MessageBoxIcon.Information)
                                             Return False
                                         End If
                                     Else

@@ -117,8 +117,8 @@ Namespace eBook
         Public Const MSG_ERROR_DESCONOCIDO As String = "Error desconocido en "
         Public Const MSG_NO_IDENTIFICADOR_REPORTE As String = "El reporte no tiene identificador."
         ''' <summary>Opens and closes the text of a report procedure's script.</summary>
-        Public Const RPT_START_PROCEDURE_DELIMITER As String = ""
-        Public Const RPT_END_PROCEDURE_DELIMITER As String = ""
+        Public Const RPT_START_PROCEDURE_DELIMITER As String = "'INICIO'"
+        Public Const RPT_END_PROCEDURE_DELIMITER As String = "'FIN'"
         ''' <summary>End-of-line marker in a stored report query.</summary>
         Public Const DES_FIN_LINEA As String = "<FL>"
         ''' <summary>Caption of the prompt controls' error messages.</summary>

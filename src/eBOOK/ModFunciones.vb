@@ -30,7 +30,7 @@ Public Module ModFunciones
     End Property
 #End Region
     Public Function SoloNumeros(ByVal Keyascii As Short, ByVal texto As String) As Short
-        If (InStr("0123456789.", Chr(Keyascii)) = 0) Then
+        If (InStr("0123456789", Chr(Keyascii)) = 0) Then
             SoloNumeros = 0
         Else
             SoloNumeros = Keyascii
@@ -139,7 +139,7 @@ Public Module ModFunciones
                 End If
             End If
 
-            sqlstatement2 = ("update " & table_name & " set " & Book.sqlCamposENC & ",PP='N'")
+            sqlstatement2 = ("update " & table_name & " set PP='N'")
             cmd.CommandText = sqlstatement2
 
             Dim odaUP As New SqlDataAdapter(cmd)

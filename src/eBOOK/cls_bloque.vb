@@ -975,16 +975,16 @@ Namespace eBook
 
             If Not dtTEMP1 Is Nothing AndAlso dtTEMP1.Rows.Count > 0 Then
                 sqlCoreT = "SELECT * FROM " & TAB_ENC.Trim & " WHERE CVE_BLOQ=" & dtTEMP1.Rows(0).Item("cve_bloq").ToString.Trim & " ORDER BY ENC_ID DESC"
-                SqlHelper.ExecuteNonQuery(sql, [GLOBAL].CONFIG.CONN_STRING_BOOK)
+                SqlHelper.ExecuteNonQuery(sqlCoreT, [GLOBAL].CONFIG.CONN_STRING_BOOK)
 
-                sqlCoreT = "INSERT INTO LOGBLQ (CVE_BLQ, lst_cve_blq, fha_last_acc, iniciales) VALUES (" & TAB_ENC.Trim & "," & dtTEMP1.Rows(0).Item("cve_bloq").ToString.Trim & ",GETDATE()," & dtTEMP1.Rows(0).Item("cve_bloq").ToString.Trim & ")"
-                SqlHelper.ExecuteNonQuery(sql, [GLOBAL].CONFIG.CONN_STRING_BOOK)
+                sqlCoreT = "INSERT INTO LOGBLQ (CVE_BLQ, lst_cve_blq, fha_last_acc, iniciales) VALUES ('" & TAB_ENC.Trim & "'," & dtTEMP1.Rows(0).Item("cve_bloq").ToString.Trim & ",GETDATE()," & dtTEMP1.Rows(0).Item("cve_bloq").ToString.Trim & ")"
+                SqlHelper.ExecuteNonQuery(sqlCoreT, [GLOBAL].CONFIG.CONN_STRING_BOOK)
 
                 sqlCoreT = "SELECT * FROM " & TAB_ENC.Trim & " WHERE ENC_ID=" & dtTEMP1.Rows(0).Item("cve_bloq").ToString.Trim & " ORDER BY ENC_ID"
-                SqlHelper.ExecuteNonQuery(sql, [GLOBAL].CONFIG.CONN_STRING_BOOK)
+                SqlHelper.ExecuteNonQuery(sqlCoreT, [GLOBAL].CONFIG.CONN_STRING_BOOK)
 
                 sqlCoreT = "UPDATE " & TAB_ENC.Trim & " SET CVE_BLOQ=" & dtTEMP1.Rows(0).Item("cve_bloq").ToString.Trim & " WHERE CVE_BLOQ=" & dtTEMP1.Rows(0).Item("cve_bloq").ToString.Trim & " AND ENC_ID IS NULL"
-                SqlHelper.ExecuteNonQuery(sql, [GLOBAL].CONFIG.CONN_STRING_BOOK)
+                SqlHelper.ExecuteNonQuery(sqlCoreT, [GLOBAL].CONFIG.CONN_STRING_BOOK)
 
             End If
 
@@ -997,8 +997,8 @@ Namespace eBook
             dtTEMPENC.Clear()
             daENVIOREPORTE.Fill(dtTEMPENC)
 
-            sqlCoreT = "INSERT INTO LOGBLQ (CVE_BLQ, lst_cve_blq, fha_last_acc, iniciales) VALUES (" & TAB_ENC.Trim & "," & CVE_BLOQ & ",'" & Now.ToShortDateString & "','" & [GLOBAL].gUsuario.Iniciales & "')"
-            SqlHelper.ExecuteNonQuery(sql, [GLOBAL].CONFIG.CONN_STRING_BOOK)
+            sqlCoreT = "INSERT INTO LOGBLQ (CVE_BLQ, lst_cve_blq, fha_last_acc, iniciales) VALUES ('" & TAB_ENC.Trim & "'," & CVE_BLOQ & ",'" & Now.ToShortDateString & "','" & [GLOBAL].gUsuario.Iniciales & "')"
+            SqlHelper.ExecuteNonQuery(sqlCoreT, [GLOBAL].CONFIG.CONN_STRING_BOOK)
 
             Application.DoEvents()
 
@@ -1238,7 +1238,7 @@ Namespace eBook
 
 
     End Function
-    Public Shared Function getTemplateFromBook(ByVal bookCode As Integer) As Integer
+    Public Shared Function getTemplateFromBook(ByVal bookCode As Integer) As String
         Dim sqlSt As String = "SELECT tab_enc FROM block where block.cve_bloq=" & bookCode & " AND (tab_enc IS NOT NULL AND tab_enc!='')"
         Dim dtRet As New DataTable
         Try

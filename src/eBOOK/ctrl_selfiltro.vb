@@ -252,7 +252,7 @@ Partial Public Class CTRL_SELFILTRO
             Dim drw As DataRow
             If Not m_ctrlFiltro Is Nothing Then
                 ' "CAB" reads the header table, and any other tipoSec reads the detail table.
-                dtb = SqlHelper.ExecuteDatatable("SELECT " & m_ctrlFiltro.nomCampo & " FROM " & IIf(m_ctrlFiltro.tipoSec = "CAB", m_ctrlFiltro.Tab_Enc, m_ctrlFiltro.Tab_Det) & "" & m_ctrlFiltro.nomCampo, PROCNASA.[GLOBAL].CONFIG.CONN_STRING_BOOK)
+                dtb = SqlHelper.ExecuteDatatable("SELECT " & m_ctrlFiltro.nomCampo & " FROM " & IIf(m_ctrlFiltro.tipoSec = "CAB", m_ctrlFiltro.Tab_Enc, m_ctrlFiltro.Tab_Det) & " ORDER BY " & m_ctrlFiltro.nomCampo, PROCNASA.[GLOBAL].CONFIG.CONN_STRING_BOOK)
                 If Not dtb Is Nothing Then
                     If dtb.Rows.Count > 0 Then
                         drw = PROCNASA.Funciones.ayudaF4x_(dtb, String.Empty, "1|" & m_ctrlFiltro.descCampos, m_ctrlFiltro.nomCampo, m_ctrlFiltro.descCampos, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty)
@@ -265,7 +265,7 @@ Partial Public Class CTRL_SELFILTRO
                 End If
             Else
                 If TablaAyuda.Trim <> String.Empty AndAlso nomCampo.Trim <> String.Empty Then
-                    dtb = SqlHelper.ExecuteDatatable("SELECT " & nomCampo & " FROM " & TablaAyuda & "" & nomCampo, PROCNASA.[GLOBAL].CONFIG.CONN_STRING_BOOK)
+                    dtb = SqlHelper.ExecuteDatatable("SELECT " & nomCampo & " FROM " & TablaAyuda & " ORDER BY " & nomCampo, PROCNASA.[GLOBAL].CONFIG.CONN_STRING_BOOK)
                     If Not dtb Is Nothing Then
                         If dtb.Rows.Count > 0 Then
                             drw = PROCNASA.Funciones.ayudaF4x_(dtb, String.Empty, "1|" & m_descFiltro, nomCampo, m_descFiltro, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty)

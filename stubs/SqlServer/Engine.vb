@@ -15,6 +15,8 @@ Namespace SqlStandIn
         Public RowCount As Long
         Public Identity As Object
         Public Database As String = "master"
+        Public FetchStatus As Long = -1 ' @@FETCH_STATUS
+        Public Browse As Boolean, FmtOnly As Boolean ' SET NO_BROWSETABLE / SET FMTONLY (SqlClient's KeyInfo / SchemaOnly)
         Public Sub Reset()
             NoCount = False : RowCount = 0 : Identity = Nothing
         End Sub
@@ -28,11 +30,19 @@ Namespace SqlStandIn
     Public Class Scope
         Public ReadOnly Vars As New Dictionary(Of String, Variable)(StringComparer.OrdinalIgnoreCase)
         Public InProc As Boolean
+        ' cursors: name -> (select tokens, rows once OPEN, next row index)
+        Public ReadOnly Cursors As New Dictionary(Of String, CursorState)(StringComparer.OrdinalIgnoreCase)
         Public ReadOnly Property DoneType As Integer
             Get
                 Return If(InProc, TdsOut.T_DONEINPROC, TdsOut.T_DONE)
             End Get
         End Property
+    End Class
+
+    Public Class CursorState
+        Public Query As List(Of Tok)
+        Public Rows As List(Of Object())
+        Public Pos As Integer
     End Class
 
     Public Class ProcParam
@@ -91,6 +101,17 @@ Namespace SqlStandIn
                  "CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS type FROM sqlite_master " &
                  "WHERE type IN ('table','view') AND name NOT LIKE 'sqlite%' AND name NOT IN ('__procs','sysobjects') " &
                  "UNION ALL SELECT name, 'P', 'P' FROM __procs")
+            ' INFORMATION_SCHEMA.TABLES / .VIEWS (the tokenizer names them INFORMATION_SCHEMA_TABLES / _VIEWS)
+            Exec("CREATE VIEW INFORMATION_SCHEMA_TABLES AS SELECT 'MINETRA' AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, name COLLATE NOCASE AS TABLE_NAME, " &
+                 "CASE type WHEN 'table' THEN 'BASE TABLE' ELSE 'VIEW' END AS TABLE_TYPE FROM sqlite_master " &
+                 "WHERE type IN ('table','view') AND name NOT LIKE 'sqlite%' AND name NOT LIKE '#%' AND name <> '__procs' AND name NOT LIKE 'INFORMATION^_SCHEMA%' ESCAPE '^' AND name <> 'sysobjects'")
+            Exec("CREATE VIEW INFORMATION_SCHEMA_VIEWS AS SELECT TABLE_CATALOG, TABLE_SCHEMA, TABLE_NAME FROM INFORMATION_SCHEMA_TABLES WHERE TABLE_TYPE = 'VIEW'")
+            ' sys.procedures / sys.parameters / sys.types (the tokenizer names them sys_procedures, ...); a procedure's parameters are numbered from 1
+            Exec("CREATE TABLE __params (object_id INTEGER, name TEXT, parameter_id INTEGER, system_type_id INTEGER)")
+            Exec("CREATE VIEW sys_procedures AS SELECT name, rowid AS object_id FROM __procs")
+            Exec("CREATE VIEW sys_parameters AS SELECT object_id, name, parameter_id, system_type_id, system_type_id AS user_type_id FROM __params")
+            Exec("CREATE TABLE sys_types (name TEXT COLLATE NOCASE, system_type_id INTEGER, user_type_id INTEGER)")
+            Exec("INSERT INTO sys_types VALUES ('int',56,56),('bit',104,104),('datetime',61,61),('decimal',106,106),('float',62,62),('char',175,175),('varchar',167,167),('nvarchar',231,231),('sysname',231,256)")
         End Sub
 
         Private Sub Exec(sql As String, ParamArray ps As Object())
@@ -186,6 +207,12 @@ Namespace SqlStandIn
                     End If
                 Case SK.CreateProc
                     DefineProc(s.Toks)
+                Case SK.WhileLoop
+                    Dim n = 0
+                    While EvalCond(s.Cond, sc, ses)
+                        n += 1 : If n > 1000000 Then Throw New TSqlError(50000, "WHILE: too many iterations in the stand-in.")
+                        Run(s.ThenS, sc, ses, out)
+                    End While
                 Case Else
                     RunSimple(s, sc, ses, out)
             End Select
@@ -199,7 +226,16 @@ Namespace SqlStandIn
                 ExecTokens(t, 0, sc, ses, out) : Return
             End If
             Select Case u
-                Case "DECLARE" : DoDeclare(t, sc, ses)
+                Case "DECLARE"
+                    If t.Count > 2 AndAlso t(1).Kind <> TK.Var AndAlso t(2).Eq("CURSOR") Then DeclareCursor(t, sc) Else DoDeclare(t, sc, ses)
+                Case "OPEN", "FETCH", "CLOSE", "DEALLOCATE"
+                    CursorStmt(t, sc, ses)
+                Case "RAISERROR" ' RAISERROR('msg', severity, state): severity above 10 is an error (number 50000)
+                    Dim args = SplitTop(t, 2, Match(t, 1) - 1)
+                    Dim msg = AsText(EvalExpr(args(0), sc, ses)).Replace("%%", "%")
+                    If args.Count < 2 OrElse Convert.ToInt64(EvalExpr(args(1), sc, ses)) > 10 Then Throw New TSqlError(50000, msg)
+                Case "UPDATE"
+                    If Not (t.Count > 1 AndAlso t(1).Eq("STATISTICS")) Then RunStatement(t, sc, ses, out) ' UPDATE STATISTICS: nothing to do
                 Case "SET"
                     If t.Count > 1 AndAlso t(1).Kind = TK.Var Then
                         If t.Count < 4 OrElse Not t(2).Eq("=") Then Throw New TSqlError(102, "Incorrect syntax near '" & t(1).Text & "'.")
@@ -207,6 +243,10 @@ Namespace SqlStandIn
                         ses.RowCount = 1
                     ElseIf t.Count > 2 AndAlso t(1).Eq("NOCOUNT") Then
                         ses.NoCount = t(2).Eq("ON")
+                    ElseIf t.Count > 2 AndAlso t(1).Eq("NO_BROWSETABLE") Then
+                        ses.Browse = t(2).Eq("ON")
+                    ElseIf t.Count > 2 AndAlso t(1).Eq("FMTONLY") Then
+                        ses.FmtOnly = t(2).Eq("ON")
                     End If ' other SET options (XACT_ABORT, ANSI_NULLS, ...) are accepted and ignored
                 Case "BEGIN", "COMMIT", "ROLLBACK"
                     ' transactions are accepted and ignored (one shared SQLite connection)
@@ -229,7 +269,7 @@ Namespace SqlStandIn
 
         Private Function NewRewriter(sc As Scope, ses As Session) As Rewriter
             Return New Rewriter With {
-                .RowCount = ses.RowCount, .Identity = ses.Identity,
+                .RowCount = ses.RowCount, .Identity = ses.Identity, .FetchStatus = ses.FetchStatus, .InsertColumns = AddressOf InsertColumns,
                 .IsStringVar = Function(n)
                                    Dim v As Variable = Nothing
                                    If Not sc.Vars.TryGetValue(n, v) Then Return False
@@ -237,13 +277,28 @@ Namespace SqlStandIn
                                End Function}
         End Function
 
+        ''' <summary>The columns that an INSERT without a column list fills: Nothing when the table
+        ''' has no identity or computed column (SQLite's own rule is then the same).</summary>
+        Private Function InsertColumns(table As String) As List(Of String)
+            Dim info = Query("PRAGMA table_xinfo(""" & table.Replace("""", """""") & """)", New List(Of Tok), New Scope)
+            Dim cols As New List(Of String)
+            For Each r In info.Rows ' cid, name, type, notnull, dflt, pk, hidden
+                Dim isIdentity = Convert.ToInt64(r(5)) = 1 AndAlso String.Equals(CStr(r(2)), "INTEGER", StringComparison.OrdinalIgnoreCase)
+                If Not isIdentity AndAlso Convert.ToInt64(r(6)) = 0 Then cols.Add(CStr(r(1)))
+            Next
+            Return If(cols.Count < info.Rows.Count, cols, Nothing)
+        End Function
+
         ''' <summary>Runs an ordinary statement on SQLite; sends its result set or row count.</summary>
         Private Sub RunStatement(t As List(Of Tok), sc As Scope, ses As Session, out As TdsOut)
-            Dim rw = NewRewriter(sc, ses).Rewrite(t)
+            If ses.FmtOnly AndAlso Not t(0).Eq("SELECT") Then Return ' SET FMTONLY ON: nothing is changed
+            Dim rwr = NewRewriter(sc, ses)
+            Dim rw = rwr.Rewrite(t)
             Dim res = Query(Render(rw), rw, sc)
+            If ses.FmtOnly AndAlso res.Names IsNot Nothing Then res.Rows.Clear() ' only the columns
             Dim countFlag = If(ses.NoCount, 0, TdsOut.ST_COUNT)
             If res.Names IsNot Nothing Then
-                out.ResultSet(BuildColumns(res.Names, res.Decls, res.Rows), res.Rows)
+                out.ResultSet(BuildColumns(res.Names, res.Decls, res.Rows), res.Rows, If(ses.Browse, Browse(rw, res.Names), Nothing))
                 ses.RowCount = res.Rows.Count
                 out.Done(sc.DoneType, countFlag, &HC1, res.Rows.Count)
                 Return
@@ -257,8 +312,42 @@ Namespace SqlStandIn
             If cmd = 0 Then Return
             ses.RowCount = res.Affected
             If cmd = &HC3 AndAlso res.Affected > 0 Then ses.Identity = Query("SELECT last_insert_rowid()", New List(Of Tok), sc).Rows(0)(0)
+            If cmd = &HC3 AndAlso rwr.Output IsNot Nothing Then ' OUTPUT inserted.c, ...: the inserted row's columns
+                Dim o = Query("SELECT " & String.Join(", ", rwr.Output.Select(Function(c) Quote(c))) & " FROM " & Quote(rwr.OutputTable) &
+                              " WHERE rowid = last_insert_rowid() AND " & res.Affected & " > 0", New List(Of Tok), sc)
+                out.ResultSet(BuildColumns(o.Names, o.Decls, o.Rows), o.Rows)
+            End If
             out.Done(sc.DoneType, countFlag, cmd, res.Affected)
         End Sub
+
+        Private Shared Function Quote(name As String) As String
+            Return """" & name.Replace("""", """""") & """"
+        End Function
+
+        ''' <summary>Browse-mode facts of SELECT ... FROM one table [WHERE/ORDER BY ...] (Nothing for any other form).</summary>
+        Private Function Browse(rw As List(Of Tok), names As List(Of String)) As BrowseInfo
+            Dim f = -1, d = 0
+            For k = 1 To rw.Count - 1
+                If rw(k).Kind = TK.Op AndAlso rw(k).Text = "(" Then d += 1
+                If rw(k).Kind = TK.Op AndAlso rw(k).Text = ")" Then d -= 1
+                If d = 0 AndAlso rw(k).Eq("FROM") Then f = k : Exit For
+            Next
+            If f < 0 OrElse f + 1 >= rw.Count OrElse Not rw(f + 1).IsName Then Return Nothing
+            If f + 2 < rw.Count AndAlso Not (rw(f + 2).Eq("WHERE") OrElse rw(f + 2).Eq("ORDER")) Then Return Nothing
+            Dim info = Query("PRAGMA table_info(" & Quote(rw(f + 1).Text) & ")", New List(Of Tok), New Scope)
+            If info.Rows.Count = 0 Then Return Nothing
+            Dim n = names.Count
+            Dim b As New BrowseInfo With {.Table = rw(f + 1).Text, .InTable = New Boolean(n - 1) {}, .Key = New Boolean(n - 1) {}, .Identity = New Boolean(n - 1) {}}
+            For k = 0 To n - 1
+                For Each r In info.Rows ' cid, name, type, notnull, dflt, pk
+                    If Not String.Equals(CStr(r(1)), names(k), StringComparison.OrdinalIgnoreCase) Then Continue For
+                    b.InTable(k) = True
+                    b.Key(k) = Convert.ToInt64(r(5)) > 0
+                    b.Identity(k) = b.Key(k) AndAlso String.Equals(CStr(r(2)), "INTEGER", StringComparison.OrdinalIgnoreCase)
+                Next
+            Next
+            Return b
+        End Function
 
         ''' <summary>Executes SQL on SQLite binding the @variables that occur in toks.</summary>
         Private Function Query(sql As String, toks As List(Of Tok), sc As Scope) As QueryResult
@@ -390,6 +479,42 @@ Namespace SqlStandIn
             Next
         End Sub
 
+        ' DECLARE c CURSOR [LOCAL|GLOBAL|FAST_FORWARD|...] FOR select
+        Private Shared Sub DeclareCursor(t As List(Of Tok), sc As Scope)
+            Dim f = t.FindIndex(Function(x) x.Eq("FOR"))
+            If f < 0 OrElse f + 1 >= t.Count Then Throw New TSqlError(102, "Incorrect syntax near 'CURSOR'.")
+            sc.Cursors(t(1).Text) = New CursorState With {.Query = Slice(t, f + 1)}
+        End Sub
+
+        ' OPEN c (runs its query now) / FETCH [NEXT] [FROM] c [INTO @a, ...] / CLOSE c / DEALLOCATE c
+        Private Sub CursorStmt(t As List(Of Tok), sc As Scope, ses As Session)
+            Dim j = 1
+            If t(0).Eq("FETCH") AndAlso j < t.Count AndAlso t(j).Eq("NEXT") Then j += 1
+            If t(0).Eq("FETCH") AndAlso j < t.Count AndAlso t(j).Eq("FROM") Then j += 1
+            If j >= t.Count Then Throw New TSqlError(102, "Incorrect syntax near '" & t(0).Text & "'.")
+            Dim c As CursorState = Nothing
+            If Not sc.Cursors.TryGetValue(t(j).Text, c) Then Throw New TSqlError(16916, "A cursor with the name '" & t(j).Text & "' does not exist.")
+            Select Case t(0).U
+                Case "OPEN"
+                    Dim rw = NewRewriter(sc, ses).Rewrite(c.Query)
+                    c.Rows = Query(Render(rw), rw, sc).Rows : c.Pos = 0
+                Case "CLOSE"
+                    c.Rows = Nothing
+                Case "DEALLOCATE"
+                    sc.Cursors.Remove(t(j).Text)
+                Case "FETCH"
+                    If c.Rows Is Nothing Then Throw New TSqlError(16917, "Cursor is not open.")
+                    If c.Pos >= c.Rows.Count Then ses.FetchStatus = -1 : Return
+                    Dim row = c.Rows(c.Pos)
+                    c.Pos += 1
+                    ses.FetchStatus = 0
+                    If j + 1 < t.Count AndAlso t(j + 1).Eq("INTO") Then
+                        Dim targets = SplitTop(t, j + 2, t.Count - 1)
+                        For k = 0 To Math.Min(targets.Count, row.Length) - 1 : Assign(sc, targets(k)(0).Text, row(k)) : Next
+                    End If
+            End Select
+        End Sub
+
         ' SELECT @a = expr, @b = expr FROM ...  (assignment select: no result set)
         Private Shared Function SelectListStart(t As List(Of Tok)) As Integer
             Dim j = 1
@@ -474,6 +599,10 @@ Namespace SqlStandIn
             End If
             Procs(p.Name) = p
             Exec("INSERT OR REPLACE INTO __procs(name) VALUES (@p0)", p.Name)
+            Exec("DELETE FROM __params WHERE object_id NOT IN (SELECT rowid FROM __procs)")
+            For k = 0 To p.Params.Count - 1
+                Exec("INSERT INTO __params SELECT rowid, @p1, @p2, IFNULL((SELECT system_type_id FROM sys_types WHERE name = @p3), 0) FROM __procs WHERE name = @p0", p.Name, p.Params(k).Name, k + 1, TypeBase(p.Params(k).TypeName))
+            Next
         End Sub
 
         Private Sub DropProcs(t As List(Of Tok))
@@ -486,6 +615,7 @@ Namespace SqlStandIn
                     Throw New TSqlError(3701, "Cannot drop the procedure '" & name & "', because it does not exist or you do not have permission.")
                 End If
                 Exec("DELETE FROM __procs WHERE name = @p0", name)
+                Exec("DELETE FROM __params WHERE object_id NOT IN (SELECT rowid FROM __procs)")
             Next
         End Sub
 
@@ -558,13 +688,22 @@ Namespace SqlStandIn
             End If
             Dim saveNoCount = ses.NoCount
             Try
-                For Each s In body : Run(s, sc, ses, out) : Next
+                Dim temps = TempTables()
+                Try
+                    For Each s In body : Run(s, sc, ses, out) : Next
+                Finally ' a procedure's own #temp tables end with it
+                    For Each nm In TempTables().Except(temps) : Exec("DROP TABLE """ & nm.Replace("""", """""") & """") : Next
+                End Try
             Finally
                 ses.NoCount = saveNoCount
             End Try
             out.ReturnStatus(0)
             out.Done(TdsOut.T_DONEPROC, 0, &HE0, 0)
         End Sub
+
+        Private Function TempTables() As List(Of String)
+            Return Query("SELECT name FROM sqlite_master WHERE type = 'table' AND name LIKE '#%'", New List(Of Tok), New Scope).Rows.Select(Function(r) CStr(r(0))).ToList()
+        End Function
 
         ''' <summary>sp_executesql @stmt, @params, @p1 = v1, ...: declares the parameters in sc, returns the parsed statements.</summary>
         Private Function PrepareExecuteSql(args As List(Of Arg), sc As Scope) As List(Of Stmt)

@@ -136,9 +136,24 @@ Namespace SqlStandIn
             Dim r As New List(Of Tok)
             Dim i = 0
             While i < t.Count
-                If t(i).IsName AndAlso String.Equals(t(i).Text, "dbo", StringComparison.OrdinalIgnoreCase) AndAlso i + 2 < t.Count AndAlso t(i + 1).Kind = TK.Op AndAlso t(i + 1).Text = "." AndAlso t(i + 2).IsName Then
+                If t(i).IsName AndAlso String.Equals(t(i).Text, "tempdb", StringComparison.OrdinalIgnoreCase) AndAlso i + 2 < t.Count AndAlso t(i + 1).Kind = TK.Op AndAlso t(i + 1).Text = "." AndAlso t(i + 2).IsName Then
+                    ' Tempdb.dbo.sysobjects: one database here, so the database part goes too
+                    t(i + 2) = New Tok(t(i + 2).Kind, t(i + 2).Text, t(i).Sp)
+                    i += 2
+                    Continue While
+                End If
+                If t(i).IsName AndAlso (String.Equals(t(i).Text, "dbo", StringComparison.OrdinalIgnoreCase) OrElse String.Equals(t(i).Text, "ebook", StringComparison.OrdinalIgnoreCase)) AndAlso i + 2 < t.Count AndAlso t(i + 1).Kind = TK.Op AndAlso t(i + 1).Text = "." AndAlso t(i + 2).IsName Then
+                    ' ebook. (the dashboards' schema) is dropped like dbo.: EBOOK.T and ebook.t are one table
                     Dim nx = t(i + 2)
                     r.Add(New Tok(nx.Kind, nx.Text, t(i).Sp))
+                    i += 3
+                ElseIf t(i).IsName AndAlso String.Equals(t(i).Text, "INFORMATION_SCHEMA", StringComparison.OrdinalIgnoreCase) AndAlso i + 2 < t.Count AndAlso t(i + 1).Kind = TK.Op AndAlso t(i + 1).Text = "." AndAlso t(i + 2).IsName Then
+                    ' INFORMATION_SCHEMA.TABLES -> the view INFORMATION_SCHEMA_TABLES (Engine.New)
+                    r.Add(New Tok(TK.Word, "INFORMATION_SCHEMA_" & t(i + 2).Text.ToUpperInvariant(), t(i).Sp))
+                    i += 3
+                ElseIf t(i).IsName AndAlso String.Equals(t(i).Text, "sys", StringComparison.OrdinalIgnoreCase) AndAlso i + 2 < t.Count AndAlso t(i + 1).Kind = TK.Op AndAlso t(i + 1).Text = "." AndAlso {"PROCEDURES", "PARAMETERS", "TYPES"}.Contains(t(i + 2).Text.ToUpperInvariant()) Then
+                    ' sys.procedures -> the view sys_procedures (Engine.New)
+                    r.Add(New Tok(TK.Word, "sys_" & t(i + 2).Text.ToLowerInvariant(), t(i).Sp))
                     i += 3
                 Else
                     r.Add(t(i)) : i += 1
@@ -209,6 +224,7 @@ Namespace SqlStandIn
         Block
         IfElse
         CreateProc
+        WhileLoop ' WHILE Cond ThenS
     End Enum
 
     Public Class Stmt
@@ -225,7 +241,11 @@ Namespace SqlStandIn
     Public Class Parser
         Public Shared ReadOnly StartWords As New HashSet(Of String)(
             {"SELECT", "INSERT", "UPDATE", "DELETE", "CREATE", "DROP", "ALTER", "EXEC", "EXECUTE", "DECLARE",
-             "SET", "IF", "BEGIN", "COMMIT", "ROLLBACK", "WITH", "TRUNCATE"}, StringComparer.OrdinalIgnoreCase)
+             "SET", "IF", "BEGIN", "COMMIT", "ROLLBACK", "WITH", "TRUNCATE", "WHILE", "RAISERROR",
+             "OPEN", "FETCH", "CLOSE", "DEALLOCATE"}, StringComparer.OrdinalIgnoreCase)
+        ' OPEN/FETCH/CLOSE/DEALLOCATE start a statement only in a batch that declares a cursor
+        Private Shared ReadOnly CursorWords As New HashSet(Of String)({"OPEN", "FETCH", "CLOSE", "DEALLOCATE"}, StringComparer.OrdinalIgnoreCase)
+        Private hasCursor As Boolean
 
         Private ReadOnly t As List(Of Tok)
         Private p As Integer
@@ -258,6 +278,14 @@ Namespace SqlStandIn
             SkipSemis()
             If p >= t.Count Then Throw New TSqlError(102, "Incorrect syntax near the end of the batch.")
             Dim tk = t(p)
+            If tk.Eq("DECLARE") AndAlso p + 2 < t.Count AndAlso t(p + 1).IsName AndAlso t(p + 2).Eq("CURSOR") Then hasCursor = True
+            If tk.Eq("WHILE") Then
+                p += 1
+                Dim s As New Stmt With {.Kind = SK.WhileLoop, .Cond = Collect(False)}
+                If s.Cond.Count = 0 Then Throw New TSqlError(102, "Incorrect syntax near 'WHILE'.")
+                s.ThenS = ParseStmt()
+                Return s
+            End If
             If tk.Eq("IF") Then
                 p += 1
                 Dim s As New Stmt With {.Kind = SK.IfElse, .Cond = Collect(False)}
@@ -323,7 +351,9 @@ Namespace SqlStandIn
 
         Private Function StartsHere(u As String, first As String, r As List(Of Tok), sawValues As Boolean, sawSelect As Boolean, sawSet As Boolean) As Boolean
             Dim pu = If(r.Count > 0, r(r.Count - 1).U, "")
-            If pu = "ON" AndAlso (u = "DELETE" OrElse u = "UPDATE") Then Return False ' FOREIGN KEY ... ON DELETE
+            If pu = "ON" AndAlso (u = "DELETE" OrElse u = "UPDATE") AndAlso (first = "CREATE" OrElse first = "ALTER") Then Return False ' FOREIGN KEY ... ON DELETE (not SET NOCOUNT ON / UPDATE ...)
+            If CursorWords.Contains(u) AndAlso Not hasCursor Then Return False
+            If u = "SELECT" AndAlso pu = "FOR" AndAlso first = "DECLARE" Then Return False ' DECLARE c CURSOR ... FOR SELECT
             Select Case u
                 Case "SELECT"
                     If pu = "UNION" OrElse pu = "ALL" OrElse pu = "EXCEPT" OrElse pu = "INTERSECT" Then Return False
@@ -350,7 +380,12 @@ Namespace SqlStandIn
     Public Class Rewriter
         Public RowCount As Long
         Public Identity As Object
+        Public FetchStatus As Long = -1
         Public IsStringVar As Func(Of String, Boolean) = Function(n) False
+        ''' <summary>The columns a positional INSERT fills (all but identity and computed), or Nothing.</summary>
+        Public InsertColumns As Func(Of String, List(Of String)) = Function(n) Nothing
+        ''' <summary>After Rewrite of INSERT INTO t (...) OUTPUT inserted.c, ... : t and the c names (else Nothing).</summary>
+        Public Output As List(Of String), OutputTable As String
 
         Private Shared ReadOnly Hints As New HashSet(Of String)({"NOLOCK", "READUNCOMMITTED", "ROWLOCK", "UPDLOCK", "HOLDLOCK", "TABLOCK", "READPAST"}, StringComparer.OrdinalIgnoreCase)
 
@@ -369,6 +404,36 @@ Namespace SqlStandIn
             ' INSERT tbl (...) without INTO / DELETE tbl WHERE without FROM
             If t.Count > 1 AndAlso t(0).Eq("INSERT") AndAlso Not t(1).Eq("INTO") Then t.Insert(1, W("INTO"))
             If t.Count > 1 AndAlso t(0).Eq("DELETE") AndAlso Not t(1).Eq("FROM") Then t.Insert(1, W("FROM"))
+            ' DELETE FROM t FROM t [WHERE ...]: the second FROM names the same one table
+            If t.Count > 4 AndAlso t(0).Eq("DELETE") AndAlso t(2).IsName AndAlso t(3).Eq("FROM") AndAlso t(4).IsName AndAlso
+               String.Equals(t(2).Text, t(4).Text, StringComparison.OrdinalIgnoreCase) AndAlso (t.Count = 5 OrElse t(5).Eq("WHERE")) Then t.RemoveRange(3, 2)
+            If t(0).Eq("INSERT") Then UnwrapInsertSelect(t)
+            ' INSERT INTO t (...) OUTPUT inserted.c, ... VALUES/SELECT: the clause goes; the engine sends the row
+            Dim oi = If(t(0).Eq("INSERT"), t.FindIndex(Function(x) x.Eq("OUTPUT")), -1)
+            If oi > 2 AndAlso t(2).IsName Then
+                Dim e = oi + 1
+                Output = New List(Of String)
+                While e + 2 < t.Count AndAlso t(e).Eq("INSERTED") AndAlso Nx(t, e + 1, ".") AndAlso t(e + 2).IsName
+                    Output.Add(t(e + 2).Text) : e += 3
+                    If Nx(t, e, ",") Then e += 1 Else Exit While
+                End While
+                OutputTable = t(2).Text
+                t.RemoveRange(oi, e - oi)
+            End If
+            ' INSERT INTO tbl VALUES (...) with no column list: SQL Server skips identity and computed columns
+            If t.Count > 3 AndAlso t(0).Eq("INSERT") AndAlso t(2).IsName AndAlso t(3).Eq("VALUES") Then
+                Dim cols = InsertColumns(t(2).Text)
+                If cols IsNot Nothing Then
+                    Dim list As New List(Of Tok) From {Op("(")}
+                    For Each c In cols
+                        If list.Count > 1 Then list.Add(Op(",", False))
+                        list.Add(New Tok(TK.Ident, c, list.Count > 1))
+                    Next
+                    list.Add(Op(")", False))
+                    t.InsertRange(3, list)
+                End If
+            End If
+            If t(0).Eq("SELECT") Then RewriteSelectInto(t)
             ' Right to left, so every rewrite only touches tokens at or after the current index.
             For i = t.Count - 1 To 0 Step -1
                 Dim k = t(i)
@@ -397,6 +462,29 @@ Namespace SqlStandIn
                         t(i) = Literal(Identity, k.Sp)
                     Case "@@ROWCOUNT"
                         t(i) = Literal(RowCount, k.Sp)
+                    Case "@@FETCH_STATUS"
+                        t(i) = Literal(FetchStatus, k.Sp)
+                    Case "SUBSTRING" ' SUBSTRING(s,a,n) -> substr(s,a,n)
+                        If Nx(t, i + 1, "(") Then t(i) = W("substr", k.Sp)
+                    Case "CHARINDEX" ' CHARINDEX(find, s) -> instr(s, find)
+                        If Nx(t, i + 1, "(") Then
+                            Dim m = Match(t, i + 1)
+                            Dim args = SplitTop(t, i + 2, m - 1)
+                            If args.Count = 2 Then
+                                Dim nt As New List(Of Tok) From {W("instr", k.Sp), Op("(", False)}
+                                nt.AddRange(args(1)) : nt.Add(Op(",", False)) : nt.AddRange(args(0)) : nt.Add(Op(")", False))
+                                t.RemoveRange(i, m - i + 1) : t.InsertRange(i, nt)
+                            End If
+                        End If
+                    Case "OBJECT_ID" ' OBJECT_ID('[s].[name]') -> (SELECT 1 FROM sysobjects WHERE name = 'name'), or NULL
+                        If Nx(t, i + 1, "(") AndAlso i + 2 < t.Count AndAlso t(i + 2).Kind = TK.Str Then
+                            Dim m = Match(t, i + 1)
+                            Dim nm = t(i + 2).Text
+                            Dim parts = Tokenize(nm).Where(Function(x) x.IsName).ToList()
+                            If parts.Count > 0 Then nm = parts(parts.Count - 1).Text
+                            t.RemoveRange(i, m - i + 1)
+                            t.InsertRange(i, {Op("(", k.Sp), W("SELECT"), New Tok(TK.Num, "1"), W("FROM"), W("sysobjects"), W("WHERE"), W("name"), Op("="), New Tok(TK.Str, nm), Op(")")})
+                        End If
                     Case "LEFT" ' LEFT(s,n) -> substr(s,1,n)
                         If Nx(t, i + 1, "(") Then
                             Dim m = Match(t, i + 1), d = 0
@@ -418,6 +506,34 @@ Namespace SqlStandIn
             Next
             Return t
         End Function
+
+        ' INSERT INTO t (cols) (SELECT ...) -> INSERT INTO t (cols) SELECT ...
+        Private Shared Sub UnwrapInsertSelect(t As List(Of Tok))
+            For k = 2 To t.Count - 2
+                If Nx(t, k, "(") AndAlso t(k + 1).Eq("SELECT") Then
+                    Dim m = Match(t, k)
+                    If m = t.Count - 1 Then t.RemoveAt(m) : t.RemoveAt(k)
+                    Return
+                End If
+            Next
+        End Sub
+
+        ' SELECT list INTO new FROM ... -> CREATE TABLE new AS SELECT list FROM ...
+        Private Shared Sub RewriteSelectInto(t As List(Of Tok))
+            Dim d = 0
+            For k = 1 To t.Count - 2
+                If Nx(t, k, "(") Then d += 1
+                If Nx(t, k, ")") Then d -= 1
+                If d <> 0 Then Continue For
+                If t(k).Eq("FROM") Then Return
+                If t(k).Eq("INTO") AndAlso t(k + 1).IsName Then
+                    Dim nm = t(k + 1)
+                    t.RemoveRange(k, 2)
+                    t.InsertRange(0, {W("CREATE", t(0).Sp), W("TABLE"), nm, W("AS")})
+                    Return
+                End If
+            Next
+        End Sub
 
         Private Function IsStringy(t As List(Of Tok), k As Integer) As Boolean
             If k < 0 OrElse k >= t.Count Then Return False
@@ -541,6 +657,8 @@ Namespace SqlStandIn
 
         Private Function ColumnDef(it As List(Of Tok), ByRef identityCol As String) As String
             Dim name = Render(Slice(it, 0, 0))
+            ' computed column: name AS (expr) -> a virtual generated column
+            If it.Count > 2 AndAlso it(1).Eq("AS") Then Return name & " GENERATED ALWAYS AS " & Render(Rewrite(Slice(it, 2))) & " VIRTUAL"
             Dim j = 1
             Dim mapped As String = Nothing, isText = False
             If j < it.Count AndAlso it(j).IsName Then

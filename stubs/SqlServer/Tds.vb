@@ -27,6 +27,13 @@ Namespace SqlStandIn
         Public Scale As Integer
     End Class
 
+    ''' <summary>Browse-mode facts of a one-table SELECT: its table, and per result column whether it
+    ''' is a column of that table, part of its primary key, or its identity.</summary>
+    Public Class BrowseInfo
+        Public Table As String
+        Public InTable As Boolean(), Key As Boolean(), Identity As Boolean()
+    End Class
+
     ''' <summary>Builds a TDS token stream (the payload of a tabular-result message).</summary>
     Public Class TdsOut
         Public Const T_DONE As Integer = &HFD, T_DONEPROC As Integer = &HFE, T_DONEINPROC As Integer = &HFF
@@ -127,11 +134,12 @@ Namespace SqlStandIn
             LengthToken(&HAD, t)
         End Sub
 
-        Public Sub ResultSet(cols As List(Of ColumnOut), rows As List(Of Object()))
+        Public Sub ResultSet(cols As List(Of ColumnOut), rows As List(Of Object()), Optional browse As BrowseInfo = Nothing)
             Flush(True)
             B(&H81) : U16(cols.Count)
             For Each c In cols
-                I32(0) : U16(&H9) ' user type; flags: nullable, updateability unknown
+                ' user type; flags: nullable, updateability unknown (an identity column: identity, read-only)
+                I32(0) : U16(If(browse IsNot Nothing AndAlso browse.Identity(cols.IndexOf(c)), &H10, &H9))
                 Select Case c.Kind
                     Case CK.Int : B(&H26) : B(c.Size)
                     Case CK.Bit : B(&H68) : B(1)
@@ -143,6 +151,13 @@ Namespace SqlStandIn
                 End Select
                 BVar(If(c.Name, ""))
             Next
+            If browse IsNot Nothing Then ' browse mode (SET NO_BROWSETABLE ON): TABNAME, then COLINFO
+                B(&HA4) : U16(3 + 2 * browse.Table.Length) : B(1) : UsVar(browse.Table)
+                B(&HA5) : U16(3 * cols.Count)
+                For k = 0 To cols.Count - 1
+                    B(k + 1) : B(If(browse.InTable(k), 1, 0)) : B(If(browse.InTable(k), If(browse.Key(k), &H8, 0), &H4))
+                Next
+            End If
             For Each r In rows
                 B(&HD1)
                 For k = 0 To cols.Count - 1
