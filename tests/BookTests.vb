@@ -413,8 +413,9 @@ Public Class BookTests
         Assert.Equal(2, Col("SELECT * FROM W7W1_ENC_TS").Count)
     End Sub
 
-    <Fact(Skip:="frmInputReportQuestions (issue 6) builds no filter or prompt controls for this report yet and does not close: the run hangs")>
+    <Fact>
     Public Sub WorkspaceModifyTablesTakesTheReportDialogAndSavesTheSession()
+        ReportTests.EnsureConfig(db)
         Dim bid = WorkArea("2", "select " & WorkCols & " from W7W2_SRC")
         Dim ws As New CLS_WORKSPACE(bid)
         Dim ok = False

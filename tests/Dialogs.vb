@@ -29,6 +29,16 @@ Public Class Dialogs
         Return d
     End Function
 
+    Private Sub Handle(f As Form)
+        Try
+            handler(f)
+        Catch ex As Exception
+            ' A failing handler must not leave its modal form open.
+            If failure Is Nothing Then failure = ex
+            f.Close()
+        End Try
+    End Sub
+
     Private Sub Tick(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not f.Visible OrElse seen.Contains(f) Then Continue For
@@ -38,13 +48,8 @@ Public Class Dialogs
                 Messages.Add(CStr(field.GetValue(f)))
                 If answer <> DialogResult.None Then f.DialogResult = answer Else f.Close()
             ElseIf handler IsNot Nothing Then
-                Try
-                    handler(f)
-                Catch ex As Exception
-                    ' A failing handler must not leave its modal form open.
-                    If failure Is Nothing Then failure = ex
-                    f.Close()
-                End Try
+                ' Run after this tick, so that a message box the handler raises is closed by a later tick.
+                f.BeginInvoke(New MethodInvoker(Sub() Handle(f)))
             End If
         Next
     End Sub

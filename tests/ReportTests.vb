@@ -12,6 +12,11 @@ Public Class ReportTests
 
     Public Sub New(db As Db)
         Me.db = db
+        EnsureConfig(db)
+    End Sub
+
+    ''' <summary>The configuration books the report dialog reads, written once per run.</summary>
+    Friend Shared Sub EnsureConfig(db As Db)
         If Not configReady Then
             ' The two configuration books, their dbo.BLOQUE/TEMPLATE/CONFIGGENERAL rows, a lookup catalog and its table.
             db.Run("INSERT INTO BLOCK (DES_BLOQ, TAB_ENC) VALUES ('RPT_CFG_IMPORT', 'CFG_IMPORT_EXCEL_ENC'), ('RPT_CFG_REPORT', 'CFG_REPORT_VARS_ENC'), ('RPT_PROMPT_BOOK', '" & Tpl & "');" &
