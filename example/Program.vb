@@ -44,7 +44,7 @@ Public Class MainForm
         If lstBooks.SelectedValue Is Nothing Then Return
         Dim ws As New CLS_WORKSPACE(CInt(lstBooks.SelectedValue))
         If ws.ModifyTables(Nothing) Then
-            grdTable.DataSource = SqlHelper.ExecuteDatatable("SELECT * FROM " & ws.TableName, CONFIG.CONN_STRING_BOOK)
+            grdTable.DataSource = SqlHelper.ExecuteDatatable("SELECT * FROM " & ws.TableName, CLS_CONFIG.CONN_STRING_BOOK)
         End If
     End Sub
 

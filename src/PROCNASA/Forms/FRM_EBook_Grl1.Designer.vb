@@ -39,9 +39,9 @@ Namespace Global.LORVAVEX.PROCNASA.Forms.Generic
             '
             'pnlPantalla
             '
-            Me.pnlPantalla.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-            Me.pnlPantalla.Controls.Add(Me.lblTitulo)
+            Me.pnlPantalla.Dock = System.Windows.Forms.DockStyle.Fill
             Me.pnlPantalla.Controls.Add(Me.grpAreaTrabajo)
+            Me.pnlPantalla.Controls.Add(Me.lblTitulo)
             Me.pnlPantalla.Controls.Add(Me.grpBotones)
             Me.pnlPantalla.Location = New System.Drawing.Point(7, 4)
             Me.pnlPantalla.Name = "pnlPantalla"
@@ -50,7 +50,7 @@ Namespace Global.LORVAVEX.PROCNASA.Forms.Generic
             '
             'lblTitulo
             '
-            Me.lblTitulo.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+            Me.lblTitulo.Dock = System.Windows.Forms.DockStyle.Top
             Me.lblTitulo.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
             Me.lblTitulo.Location = New System.Drawing.Point(0, 0)
             Me.lblTitulo.Name = "lblTitulo"
@@ -60,7 +60,7 @@ Namespace Global.LORVAVEX.PROCNASA.Forms.Generic
             '
             'grpAreaTrabajo
             '
-            Me.grpAreaTrabajo.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+            Me.grpAreaTrabajo.Dock = System.Windows.Forms.DockStyle.Fill
             Me.grpAreaTrabajo.Location = New System.Drawing.Point(0, 32)
             Me.grpAreaTrabajo.Name = "grpAreaTrabajo"
             Me.grpAreaTrabajo.Size = New System.Drawing.Size(650, 196)
@@ -69,7 +69,7 @@ Namespace Global.LORVAVEX.PROCNASA.Forms.Generic
             '
             'grpBotones
             '
-            Me.grpBotones.Anchor = CType(((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left) Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+            Me.grpBotones.Dock = System.Windows.Forms.DockStyle.Bottom
             Me.grpBotones.Controls.Add(Me.btnCancelar)
             Me.grpBotones.Location = New System.Drawing.Point(0, 228)
             Me.grpBotones.Name = "grpBotones"
@@ -82,7 +82,7 @@ Namespace Global.LORVAVEX.PROCNASA.Forms.Generic
             Me.btnCancelar.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
             Me.btnCancelar.DialogResult = System.Windows.Forms.DialogResult.Cancel
             Me.btnCancelar.Font = New System.Drawing.Font("Tahoma", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-            Me.btnCancelar.Location = New System.Drawing.Point(538, 16)
+            Me.btnCancelar.Location = New System.Drawing.Point(426, 16)
             Me.btnCancelar.Name = "btnCancelar"
             Me.btnCancelar.Size = New System.Drawing.Size(104, 32)
             Me.btnCancelar.TabIndex = 2
