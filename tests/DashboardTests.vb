@@ -171,6 +171,23 @@ INSERT INTO ebook.TABLEROCONTROL (viewname, configfile, StoredProcedure, cvearea
     End Sub
 
     <Fact>
+    Public Sub SaveaCopyInEditModeKeepsTheConfigurationTable()
+        Dim id As Integer = NewDashboard("DSHEDIT", session:=False)
+        Dim tab As CLS_TABLEROCONTROL = Quiet(Function() New CLS_TABLEROCONTROL(id, True))
+        Dim cfg As TextBox = Nothing
+        Dim d As Dialogs = Dialogs.Run(Sub() tab.SaveaCopy(),
+                                       Sub(f As Form)
+                                           cfg = CType(f.Controls.Find("Ttablerocontrol", True)(0), TextBox)
+                                           f.Controls.Find("Tnombre", True)(0).Text = "DSHEDIT editado"
+                                           CType(f.Controls.Find("btnAceptar", True)(0), Button).PerformClick()
+                                       End Sub, DialogResult.Yes)
+        Assert.True(cfg.ReadOnly)
+        Assert.Equal("DSHEDIT_CFG", cfg.Text)
+        Dim copy As DataRow = db.Table("SELECT * FROM ebook.TABLEROCONTROL WHERE idview = (SELECT MAX(idview) FROM ebook.TABLEROCONTROL)").Rows(0)
+        Assert.Equal({"DSHEDIT editado", "DSHEDIT_CFG"}, {copy("viewname"), copy("configfile")})
+    End Sub
+
+    <Fact>
     Public Sub CopyReportsAConfigurationTableThatDoesNotExist()
         Dim id As Integer = NewDashboard("DSHNOCFG", session:=False, config:="DSHNOCFG_GONE")
         Dim d As Dialogs = Dialogs.Run(Sub() Call New CLS_TABLEROCONTROL(id, True).SaveaCopy(),
