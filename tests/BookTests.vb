@@ -436,6 +436,29 @@ Public Class BookTests
         Assert.Equal({"No existe el reporte asociado a este libro"}, d.Messages)
     End Sub
 
+    <Fact>
+    Public Sub WorkspaceModifyTablesWithArgumentsSwapsTheChainBookForTheNamedOne()
+        ReportTests.EnsureConfig(db)
+        Dim cols = "(ItemId INT, CONSL VARCHAR(10), WORKS VARCHAR(10), MANPOWER VARCHAR(10), TITLE VARCHAR(10), ACTIVITY VARCHAR(10), CONTRATO VARCHAR(10), CVE_BLOQ INT, PP VARCHAR(1), INIC VARCHAR(10))"
+        db.Run("CREATE TABLE W7CH_MRP " & cols & "; CREATE TABLE W7CH_TGT " & cols & "; INSERT INTO W7CH_TGT (ItemId, CVE_BLOQ) VALUES (31, 1), (32, 1);" &
+               "CREATE TABLE W7CH_CVT (CVE_GEN VARCHAR(5)); INSERT INTO W7CH_CVT VALUES ('ZQ');" &
+               "INSERT INTO BLOCK (DES_BLOQ, TAB_ENC) VALUES ('X7M_CHAINBK1', 'W7CH_MRP'), ('X7E_CHAINBK2', 'W7CH_BOC'), ('X7C_CHAINBK3', 'W7CH_TQJ'), ('CVT', 'W7CH_CVT')," &
+               "('ZQM_X3', 'W7CH_TGT'), ('ZQE_X3', 'W7CH_TGE'), ('ZQC_X3', 'W7CH_TGC');" &
+               "INSERT INTO BLOCK (DES_BLOQ, CVE_DOC, AREAT, TAB_ENC) VALUES ('Libro7 WS chain', 712, 1, 'W7CH_ENC')")
+        Dim bid = Id("SELECT CVE_BLOQ FROM BLOCK WHERE DES_BLOQ = 'Libro7 WS chain'")
+        Dim chain = "<Chain><ReportQuestions><REPTITLE>Cadena</REPTITLE></ReportQuestions>" &
+                    String.Concat({"M", "E", "C"}.Select(Function(p) "<WSBLOQBOOK><CVE_BLOQ>" & Id("SELECT CVE_BLOQ FROM BLOCK WHERE DES_BLOQ LIKE 'X7" & p & "_CHAINBK_'") & "</CVE_BLOQ></WSBLOQBOOK>")) & "</Chain>"
+        Dim rid = New CLS_Reportes With {.Nombre = "RPT7_WSCH", .Cadena = chain, .SentenciaSql = "select " & WorkCols & " from W7CH_MRP"}.Save()
+        db.Run("INSERT INTO MINETRA_REPO_CONFW (x, nombre, cve_bloq) VALUES (" & rid & ", 'RPT7_WSCH', " & bid & ")")
+        Dim ws As New CLS_WORKSPACE(bid)
+        Dim ok = False
+        Dim d = Dialogs.Run(Sub() ok = ws.ModifyTables(Nothing, "0", "X", "3"), Sub(f) If f.Visible Then Click(f, "Button1"))
+        Assert.Equal("", String.Join("|", d.Messages))
+        Assert.True(ok)
+        Assert.Equal({"31", "32"}, Col("SELECT ItemId FROM W7CH_ENC_TS ORDER BY ItemId"))
+        Assert.False(IO.File.Exists(IO.Path.Combine(Environment.CurrentDirectory, "ReportesXML", "TEMPORAL_REP.XML")))
+    End Sub
+
     ' ---------------------------------------------------------------- pure helpers (issue 4)
 
     <Fact>
