@@ -71,7 +71,7 @@ Namespace eBook
         ''' <summary>The signed-in user's login, quoted as an SQL literal.</summary>
         Public Shared ReadOnly Property cteENV_Usuario As String
             Get
-                Return "'" & Replace(LORVAVEX.PROCNASA.GLOBAL.gUsuario.Login, "'", "''") & "'"
+                Return "'" & ModFunciones.sqlEscape(LORVAVEX.PROCNASA.GLOBAL.gUsuario.Login) & "'"
             End Get
         End Property
     End Class

@@ -1,5 +1,4 @@
 Imports System.Text.RegularExpressions
-Imports LORVAVEX.PROCNASA.DataAccess
 
 Namespace eBook
 
@@ -73,7 +72,7 @@ Namespace eBook
 
         Private Sub frmRemplaceBooksinWS_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
             Try
-                Dim dtBooks As DataTable = SqlHelper.ExecuteDatatable("SELECT * FROM block order by des_bloq ", CONFIG.CONN_STRING_BOOK)
+                Dim dtBooks As DataTable = CLS_BLOQUE.GetAllDescBloques()
                 ' The work area's own book is the refresh's destination, never a source to replace.
                 Dim ownBook As String = String.Empty
                 If m_dtReport IsNot Nothing AndAlso m_dtReport.Rows.Count > 0 AndAlso m_dtReport.Columns.Contains("CVE_BLOQ") Then
