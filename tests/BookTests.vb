@@ -151,8 +151,8 @@ Public Class BookTests
         Assert.Empty(d.Messages)
         Assert.Equal({"PERA"}, Col("SELECT ITEM FROM W71_ENC"))
         Assert.Equal({"3", "kiwi"}, Col("SELECT Valor FROM DOC_VIEWS WHERE CVE_DOC = 70501 ORDER BY ID"))
-        Assert.Equal({"W7" & "1_ENC|" & b.CVE_BLOQ & "|TS"}, Col("SELECT CVE_BLQ || '|' || lst_cve_blq || '|' || iniciales FROM LOGBLQ WHERE CVE_BLQ = 'W71_ENC' AND iniciales = 'TS'"))
-        Assert.Equal(2, Col("SELECT * FROM LOGBLQ WHERE CVE_BLQ = 'W71_ENC'").Count)
+        Dim logged = "W7" & "1_ENC|" & b.CVE_BLOQ & "|TS"
+        Assert.Equal({logged, logged}, Col("SELECT CVE_BLQ || '|' || lst_cve_blq || '|' || iniciales FROM LOGBLQ WHERE CVE_BLQ = 'W71_ENC'"))
 
         ' cancelled: the table and the stored values stay as they were
         d = Dialogs.Run(Sub() b.refreshWorkSpace(), Sub(f)

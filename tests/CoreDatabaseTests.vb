@@ -44,12 +44,14 @@ Public Class CoreDatabaseTests
     Public Sub ExcelImportSettingsAreSavedLoadedAndReplaced()
         Dim cnf As New CLS_EXCEL_IMPORT_CNF() With {.bookCode = 511, .templateCode = 611, .BookName = "O'Neil", .WorkSheetName = "Hoja1",
             .lastFileImported = "c:\a.xls", .IncludeColumn = {"ON", "OFF", "ON"}, .ColumnName = {"A", "B", "C"}, .ColumnType = {"T", "N", "D"}}
-        Dim d = Dialogs.Run(Sub() cnf.saveConf())
-        db.Run("UPDATE EXCEL_IMPORT_CNF SET LAST_IMPORT_DATE = '2024-03-04' WHERE TEMPLATE_CODE = 611")
-        Dim byBook As New CLS_EXCEL_IMPORT_CNF(511, 611, "O'Neil")
+        Dim byBook As CLS_EXCEL_IMPORT_CNF = Nothing
+        Dim d = Dialogs.Run(Sub()
+                                cnf.saveConf()
+                                byBook = New CLS_EXCEL_IMPORT_CNF(511, 611, "O'Neil")
+                            End Sub)
         Assert.Equal(New Integer() {0, 2}, byBook.ColumnCode)
         Assert.Equal({"Hoja1", "c:\a.xls"}, {byBook.WorkSheetName, byBook.lastFileImported})
-        Assert.Equal(New Date(2024, 3, 4), byBook.lastImportDate)
+        Assert.Equal(Date.Today, byBook.lastImportDate.Date)
         Assert.Equal(511, New CLS_EXCEL_IMPORT_CNF(611).bookCode)
         Dim info = CLS_EXCEL_IMPORT_CNF.getConfigInfo(611)
         Assert.Equal({"A", "B", "C"}, info.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("COLUMN_NAME"))))
@@ -77,7 +79,7 @@ Public Class CoreDatabaseTests
                                 Assert.Null(New CLS_EXCEL_IMPORT_CNF(619).ColumnCode)
                             End Sub)
         Assert.Empty(d.Messages)
-        db.Run("INSERT INTO EXCEL_IMPORT_CNF (BOOK_CODE,TEMPLATE_CODE,BOOK_NAME,WORKSHEET_NAME) VALUES (518,618,'Nueva','H')")
+        db.Run("INSERT INTO EXCEL_IMPORT_CNF (BOOK_CODE,TEMPLATE_CODE,BOOK_NAME,WORKSHEET_NAME,LAST_IMPORT_DATE) VALUES (518,618,'Nueva','H',NULL)")
         Dim half As CLS_EXCEL_IMPORT_CNF = Nothing
         d = Dialogs.Run(Sub() half = New CLS_EXCEL_IMPORT_CNF(518, 618, "Nueva"))
         Assert.StartsWith("New", Assert.Single(d.Messages))
@@ -90,10 +92,12 @@ Public Class CoreDatabaseTests
     Public Sub VirtualFileSettingsAreSavedLoadedAndReplaced()
         Dim cnf As New CLS_FILE_VIRTUAL_CNF() With {.bookCode = 521, .templateCode = 621, .BookName = "Libro", .WorkSheetName = "S1", .lastFileImported = "f.xls",
             .IncludeColumn = {"Y", "N"}, .ColumnName = {"A", "B"}, .ColumnType = {"T", "N"}, .KeyColumn = {"Y", "N"}, .OriginalName = {"ColA", "ColB"}}
-        Dim d = Dialogs.Run(Sub() cnf.saveConf())
+        Dim loaded As CLS_FILE_VIRTUAL_CNF = Nothing
+        Dim d = Dialogs.Run(Sub()
+                                cnf.saveConf()
+                                loaded = New CLS_FILE_VIRTUAL_CNF(521, 621, "Libro")
+                            End Sub)
         Assert.Empty(d.Messages)
-        db.Run("UPDATE tb_eBook_templates SET last_import_date = '2024-05-06' WHERE Template_Code = 621")
-        Dim loaded As New CLS_FILE_VIRTUAL_CNF(521, 621, "Libro")
         Assert.Equal("A", loaded.ColumnName(Assert.Single(loaded.ColumnCode))) ' rows come in no set order
         Assert.Equal({"S1", "f.xls"}, {loaded.WorkSheetName, loaded.lastFileImported})
         Assert.Equal(1, Count("SELECT * FROM tb_eBook_templates WHERE Template_Code = 621 AND original_Name = 'ColA' AND keyColumn = 'Y' AND book_description = 'Libro'"))
@@ -239,12 +243,16 @@ Public Class CoreDatabaseTests
                "INSERT INTO AYU_TALLA VALUES ('S','Chica','A'),('M','Mediana','A')")
         Dim h As CLS_TAB_EST = Nothing
         Dim row As DataRow = Nothing
+        Dim title As String = Nothing
         Dim d = Dialogs.Run(Sub()
-                                Dim id = New CLS_TAB_EST() With {.CLAVE = "Tallas", .TABNOM = "AYU_TALLA", .CAMPO1 = "cve", .CAMPO2 = "nombre", .HEADER1 = "Clave"}.insert()
+                                Dim id = New CLS_TAB_EST() With {.CLAVE = "Tallas", .DESCRIP = "Tallas de prueba", .TABNOM = "AYU_TALLA", .CAMPO1 = "cve", .CAMPO2 = "nombre", .HEADER1 = "Clave"}.insert()
                                 h = New CLS_TAB_EST(id)
                                 row = h.showSimpleHelp()
-                            End Sub, Pick("M"))
-        Assert.Equal("Mediana", row("nombre"))
+                            End Sub, Sub(f)
+                                          title = f.Text
+                                          Pick("M")(f)
+                                      End Sub)
+        Assert.Equal({"Tallas", "Tallas de prueba", "Mediana"}, {h.CLAVE, title, CStr(row("nombre"))})
         Dialogs.Run(Sub() row = h.showSimpleHelp(), Pick(Nothing))
         Assert.Null(row)
         Assert.Empty(d.Messages)

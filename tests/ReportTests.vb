@@ -72,7 +72,7 @@ Public Class ReportTests
         Assert.Null(CLS_Reportes.findByWS(90199))
         Assert.Contains(id, CLS_Reportes.getAllReports().Rows.Cast(Of DataRow).Select(Function(x) CInt(x("ID"))))
 
-        Assert.Equal(1, CLS_Reportes.deletelog(id))
+        Assert.Equal(1, back.deletelog())
         Assert.Equal("B", New CLS_Reportes(id).Estatus)
         Assert.DoesNotContain(id, CLS_Reportes.getAllReports().Rows.Cast(Of DataRow).Select(Function(x) CInt(x("ID"))))
     End Sub
@@ -189,7 +189,7 @@ Public Class ReportTests
     <Fact>
     Public Sub DialogTakesTypedValuesAndAsksForTheMissingOne()
         Dim rpt = DialogReport("RPT_DLG_1")
-        Dim frm As New frmInputReportQuestions(rpt, rpt.dtVariables()) With {.arg1 = "", .arg2 = ""}
+        Dim frm As New frmInputReportQuestions(rpt, rpt.dtVariables())
         Dim d = Dialogs.Run(Sub() frm.ShowDialog(),
                             Sub(f As Form)
                                 Box(f, "textbox").Text = "P1"
@@ -216,6 +216,20 @@ Public Class ReportTests
         Assert.Empty(d.Messages)
         Assert.True(frm.SELECCIONOK)
         Assert.Equal("P2" & vbTab & "Proyecto dos", frm.CTRL_PNLBOOKPROMPTS.PROMPTSSELECTED)
+    End Sub
+
+    <Fact>
+    Public Sub DialogNamesTheChainBookAboveItsPrompt()
+        Dim rpt = DialogReport("RPT_DLG_3")
+        rpt.Cadena = "NB-00" & promptBook
+        Dim caption As String = Nothing
+        Dim d = Dialogs.Run(Sub() Call New frmInputReportQuestions(rpt, rpt.dtVariables()).ShowDialog(),
+                            Sub(f As Form)
+                                caption = f.Controls.Find("Labelf2", True).Single().Text
+                                f.Close()
+                            End Sub)
+        Assert.Empty(d.Messages)
+        Assert.Equal("RPT_PROMPT_BOOK", caption)
     End Sub
 
     <Fact>

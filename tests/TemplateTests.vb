@@ -101,16 +101,16 @@ Public Class TemplateTests
     <Fact>
     Public Sub FilterStringAsksTheMarkedValues()
         Dim id = WriteFilter("Ask client", "", 0, "'_FILTRO_0', 'Y', 'Importe', 'Amount', 'NUMERIC', 'DE', '>', '100', 0",
-                                                  "'_FILTRO_1', 'Y', 'Cliente', 'Client', 'STRING', 'DE', '=', '', 1")
+                                                  "'_FILTRO_1', 'O', 'Cliente', 'Client', 'STRING', 'DE', '=', '', 1")
         Dim text As String = Nothing
         Dialogs.Run(Sub() text = CLS_TEMPLATEFILTERS.getTemplateFilterString(id),
                     Sub(f As Form)
                         f.Controls.Find("txtFiltro", True).Single().Text = "ACME"
                         CType(f.Controls.Find("Button1", True)(0), Button).PerformClick()
                     End Sub)
-        Assert.Equal("Amount >'100' AND Client ='ACME'", text)
+        Assert.Equal("Amount >'100' or Client ='ACME'", text)
         Dim params As New ArrayList From {"ZETA"}
-        Assert.Equal("Amount >'100' AND Client ='ZETA'", CLS_TEMPLATEFILTERS.getTemplateFilterString(id, params))
+        Assert.Equal("Amount >'100' or Client ='ZETA'", CLS_TEMPLATEFILTERS.getTemplateFilterString(id, params))
         Dialogs.Run(Sub() text = CLS_TEMPLATEFILTERS.getTemplateFilterString(id, Nothing),
                     Sub(f As Form) CType(f.Controls.Find("btnCancelar", True)(0), Button).PerformClick())
         Assert.Equal("", text)

@@ -244,7 +244,7 @@ Namespace eBook
         Public Function deletelog() As Integer
             Try
                 If mId > 0 Then
-                    deletelog(mId)
+                    Return deletelog(mId)
                 Else
                     MessageBox.Show(MSG_NO_IDENTIFICADOR_REPORTE, TITULO_ADVERTENCIA, MessageBoxButtons.OK, MessageBoxIcon.Information)
                 End If

@@ -229,7 +229,8 @@ Public Class CLS_TAB_EST
                 adaptador.Fill(dataT)
                 If Not dataT Is Nothing AndAlso dataT.Rows.Count > 0 Then
                     With dataT.Rows(0)
-                        m_Descrip = .Item(F33xConstants.COL_NAME_CLAVE_ASC_05).ToString().Trim()
+                        m_Clave = .Item(F33xConstants.COL_NAME_CLAVE_ASC_05).ToString().Trim()
+                        m_Descrip = .Item(F33xConstants.COL_NAME_DESCRIP_ASC_05).ToString().Trim()
                         m_TabNom = .Item(F33xConstants.COL_NAME_TABNOM_ASC_05).ToString().Trim()
                         m_Campo1 = .Item(F33xConstants.COL_NAME_CAMPO1_ASC_05).ToString().Trim()
                         m_Campo2 = .Item(F33xConstants.COL_NAME_CAMPO2_ASC_05).ToString().Trim()

@@ -588,7 +588,7 @@ Namespace eBook
                                                                         IIf(myCtrlSelFiltro.tipoCampo.Trim().ToUpper() = "DATE", myCtrlSelFiltro.dtpFiltro.Value.ToShortDateString(), myCtrlSelFiltro.txtFiltro.Text.Trim())
                                                                      )
                                             If myStrFiltro.Trim() <> String.Empty Then
-                                                filterString = filterString & IIf(filterString.Trim() = String.Empty, myStrFiltro, IIf(myDataRow("Concatena").ToString().Trim().ToUpper() = "OR", " or ", " AND ") & myStrFiltro)
+                                                filterString = filterString & IIf(filterString.Trim() = String.Empty, myStrFiltro, IIf(myDataRow("Concatena").ToString().Trim().ToUpper() = "O", " or ", " AND ") & myStrFiltro)
                                             End If
                                         End If
                                     Else
@@ -599,7 +599,7 @@ Namespace eBook
                                                                      myDataRow("Valor").ToString().Trim()
                                                                 )
                                         If myStrFiltro.Trim() <> String.Empty Then
-                                            filterString = filterString & IIf(filterString.Trim() = String.Empty, myStrFiltro, IIf(myDataRow("Concatena").ToString().Trim().ToUpper() = "OR", " or ", " AND ") & myStrFiltro)
+                                            filterString = filterString & IIf(filterString.Trim() = String.Empty, myStrFiltro, IIf(myDataRow("Concatena").ToString().Trim().ToUpper() = "O", " or ", " AND ") & myStrFiltro)
                                         End If
                                     End If
                                 Next
@@ -620,7 +620,7 @@ Namespace eBook
                                                                  myDataRow("Valor").ToString().Trim()
                                                                 )
                                 If myStrFiltro.Trim() <> String.Empty Then
-                                    filterString = filterString & IIf(filterString.Trim() = String.Empty, myStrFiltro, IIf(myDataRow("Concatena").ToString().Trim().ToUpper() = "OR", " or ", " AND ") & myStrFiltro)
+                                    filterString = filterString & IIf(filterString.Trim() = String.Empty, myStrFiltro, IIf(myDataRow("Concatena").ToString().Trim().ToUpper() = "O", " or ", " AND ") & myStrFiltro)
                                 End If
                             Next
                             Return filterString
@@ -744,7 +744,7 @@ Namespace eBook
                                                                         IIf(myCtrlSelFiltro.tipoCampo.Trim().ToUpper() = "DATE", myCtrlSelFiltro.dtpFiltro.Value.ToShortDateString(), myCtrlSelFiltro.txtFiltro.Text.Trim())
                                                                      )
                                             If myStrFiltro.Trim() <> String.Empty Then
-                                                filterString = filterString & IIf(filterString.Trim() = String.Empty, myStrFiltro, IIf(myDataRow("Concatena").ToString().Trim().ToUpper() = "OR", " or ", " AND ") & myStrFiltro)
+                                                filterString = filterString & IIf(filterString.Trim() = String.Empty, myStrFiltro, IIf(myDataRow("Concatena").ToString().Trim().ToUpper() = "O", " or ", " AND ") & myStrFiltro)
                                             End If
                                         End If
                                     Else
@@ -755,7 +755,7 @@ Namespace eBook
                                                                      myDataRow("Valor").ToString().Trim()
                                                                 )
                                         If myStrFiltro.Trim() <> String.Empty Then
-                                            filterString = filterString & IIf(filterString.Trim() = String.Empty, myStrFiltro, IIf(myDataRow("Concatena").ToString().Trim().ToUpper() = "OR", " or ", " AND ") & myStrFiltro)
+                                            filterString = filterString & IIf(filterString.Trim() = String.Empty, myStrFiltro, IIf(myDataRow("Concatena").ToString().Trim().ToUpper() = "O", " or ", " AND ") & myStrFiltro)
                                         End If
                                     End If
                                 Next
@@ -776,7 +776,7 @@ Namespace eBook
                                                                  myDataRow("Valor").ToString().Trim()
                                                                 )
                                 If myStrFiltro.Trim() <> String.Empty Then
-                                    filterString = filterString & IIf(filterString.Trim() = String.Empty, myStrFiltro, IIf(myDataRow("Concatena").ToString().Trim().ToUpper() = "OR", " or ", " AND ") & myStrFiltro)
+                                    filterString = filterString & IIf(filterString.Trim() = String.Empty, myStrFiltro, IIf(myDataRow("Concatena").ToString().Trim().ToUpper() = "O", " or ", " AND ") & myStrFiltro)
                                 End If
                             Next
                             Return filterString

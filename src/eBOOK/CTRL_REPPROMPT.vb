@@ -72,10 +72,10 @@ Public Class CTRL_REPPROMPT
                 Me.Location = New Point(0, getCurrentLocation)
 
                 If Not _dtCopyBooks Is Nothing AndAlso _dtCopyBooks.Rows.Count > 0 Then
-                    Dim cRows() As DataRow = _dtCopyBooks.Select("IdBook = " & _BookRow("IdBook"), "", DataViewRowState.CurrentRows)
+                    Dim cRows() As DataRow = _dtCopyBooks.Select("Nro_Book_Ctrl = " & _BookRow("IdBook"), "", DataViewRowState.CurrentRows)
                     If cRows.Length > 0 Then
                         ' Only the first matching copy-book row supplies the caption.
-                        Me.Labelf2.Text = cRows(0).Item("Caption").ToString.Trim
+                        Me.Labelf2.Text = cRows(0).Item("Name_Book_Ctrl").ToString.Trim
                     End If
                 End If
 

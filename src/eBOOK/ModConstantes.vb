@@ -3,6 +3,7 @@ Namespace eBook
     ''' <summary>Column names, separators and messages of CLS_TAB_EST (the lookup catalog TAB_EST).</summary>
     Public NotInheritable Class F33xConstants
         Public Const COL_NAME_CLAVE_ASC_05 As String = EntityObjects.CLS_TabEstInfo.FieldName.Code
+        Public Const COL_NAME_DESCRIP_ASC_05 As String = EntityObjects.CLS_TabEstInfo.FieldName.Description
         Public Const COL_NAME_TABNOM_ASC_05 As String = EntityObjects.CLS_TabEstInfo.FieldName.TableName
         Public Const COL_NAME_CAMPO1_ASC_05 As String = EntityObjects.CLS_TabEstInfo.FieldName.Field1
         Public Const COL_NAME_CAMPO2_ASC_05 As String = EntityObjects.CLS_TabEstInfo.FieldName.Field2

@@ -977,7 +977,7 @@ Namespace eBook
                 sqlCoreT = "SELECT * FROM " & TAB_ENC.Trim & " WHERE CVE_BLOQ=" & dtTEMP1.Rows(0).Item("cve_bloq").ToString.Trim & " ORDER BY ENC_ID DESC"
                 SqlHelper.ExecuteNonQuery(sqlCoreT, [GLOBAL].CONFIG.CONN_STRING_BOOK)
 
-                sqlCoreT = "INSERT INTO LOGBLQ (CVE_BLQ, lst_cve_blq, fha_last_acc, iniciales) VALUES ('" & TAB_ENC.Trim & "'," & dtTEMP1.Rows(0).Item("cve_bloq").ToString.Trim & ",GETDATE()," & dtTEMP1.Rows(0).Item("cve_bloq").ToString.Trim & ")"
+                sqlCoreT = "INSERT INTO LOGBLQ (CVE_BLQ, lst_cve_blq, fha_last_acc, iniciales) VALUES ('" & TAB_ENC.Trim & "'," & dtTEMP1.Rows(0).Item("cve_bloq").ToString.Trim & ",GETDATE(),'" & [GLOBAL].gUsuario.Iniciales & "')"
                 SqlHelper.ExecuteNonQuery(sqlCoreT, [GLOBAL].CONFIG.CONN_STRING_BOOK)
 
                 sqlCoreT = "SELECT * FROM " & TAB_ENC.Trim & " WHERE ENC_ID=" & dtTEMP1.Rows(0).Item("cve_bloq").ToString.Trim & " ORDER BY ENC_ID"

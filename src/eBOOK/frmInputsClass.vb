@@ -28,9 +28,9 @@ Public Class frmInputReportQuestions
     Private m_ctrlFilters As CTRL_PNLFILTROS
     Private m_strReportQuery As String
 
-    Public m_arg1 As String
+    Public m_arg1 As String = String.Empty
     Private m_sessionId As String
-    Private m_arg2 As String
+    Private m_arg2 As String = String.Empty
 
 #End Region
 
