@@ -182,7 +182,7 @@ Public Class CLS_ControlBase
     End Property
     Public Property ActualizaChecka() As String
         Get
-            Return Me.pActualizaChecka.Trim()
+            Return If(Me.pActualizaChecka, String.Empty).Trim()
         End Get
         Set(ByVal value As String)
             Me.pActualizaChecka = Mid(value, 1, 2)
@@ -494,9 +494,9 @@ Public Class CLS_ControlBase
                             ModFunciones.sqlEscape(Me.DisplayFormat) & "', '" & ModFunciones.sqlEscape(Me.FunctionInParameters) & "', '" & ModFunciones.sqlEscape(Me.FunctionOutParameters) & "')"
 
                         ' ExecuteScalar hands back the first value of the first result set. The
-                        ' INSERTs produce none, so the MAX(ID_Datos) from this SELECT becomes the
-                        ' id that Insert returns.
-                        strCM &= ControlChars.NewLine & "SELECT MAX(ID_Datos) FROM " & Constantes.TABLE_TEMPLATE_CONTROL
+                        ' INSERTs produce none, so the identity of the row just inserted, read by
+                        ' this SELECT, becomes the id that Insert returns.
+                        strCM &= ControlChars.NewLine & "SELECT SCOPE_IDENTITY()"
 
                     Case "N"
                         strCM = "INSERT INTO " & Constantes.TABLE_TEMPLATE_LABEl & "(Nombre, ID_Plantilla) VALUES ('MN_LB_" & ModFunciones.sqlEscape(Me.Nombre.Trim) & "', " & Me.pPlantilla & ")"
@@ -511,7 +511,7 @@ Public Class CLS_ControlBase
                             "'" & ModFunciones.sqlEscape(Me.pFuncionAutomatica) & "', '" & ModFunciones.sqlEscape(Me.pDefValue) & "', " & Me.pPageIndex & ", " & Me.EnvironmentVariable & ", '" &
                             ModFunciones.sqlEscape(Me.DisplayFormat) & "', '" & ModFunciones.sqlEscape(Me.FunctionInParameters) & "', '" & ModFunciones.sqlEscape(Me.FunctionOutParameters) & "')"
 
-                        strCM &= ControlChars.NewLine & "SELECT MAX(ID_Datos) FROM " & Constantes.TABLE_TEMPLATE_CONTROL
+                        strCM &= ControlChars.NewLine & "SELECT SCOPE_IDENTITY()"
 
                     Case "R"
                         ' An R field is saved only when Letra starts with a letter. The emptiness
@@ -533,7 +533,7 @@ Public Class CLS_ControlBase
                                 Me.LinkToBook & ", " & If(UseColor, 1, 0) & ", " & Me.pLinkaVista & ", '" & ModFunciones.sqlEscape(Me.pDefValue) & "', " & Me.pPageIndex & ", " & Me.EnvironmentVariable & ", '" &
                                 ModFunciones.sqlEscape(Me.DisplayFormat) & "', '" & ModFunciones.sqlEscape(Me.FunctionInParameters) & "', '" & ModFunciones.sqlEscape(Me.FunctionOutParameters) & "')"
 
-                            strCM &= ControlChars.NewLine & "SELECT MAX(ID_Datos) FROM " & Constantes.TABLE_TEMPLATE_CONTROL
+                            strCM &= ControlChars.NewLine & "SELECT SCOPE_IDENTITY()"
 
                         Else
                             ' The field is not saved and Insert returns 0.
