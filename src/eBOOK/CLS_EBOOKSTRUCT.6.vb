@@ -187,7 +187,7 @@ Partial Public Class CLS_EBOOKSTRUCT
             row.IsIdentity = False
             ' InitializeQuery holds an assignment fragment that names a parameter. Its parameter
             ' name must match whatever the caller binds when it runs the fragment.
-            row.InitializeQuery = "CHGDAT = @CFGDAT"
+            row.InitializeQuery = "CHGDAT = @CHGDAT"
             lDT.Rows.Add(row)
 
             row = lDT.NewRow
