@@ -170,7 +170,7 @@ Partial Public Class CLS_EBOOKSTRUCT
             FieldDefinitionRow = schemaTable.NewRow
             FieldDefinitionRow.FieldName = "IXPart"
             FieldDefinitionRow.SQLTypeName = "int"
-            FieldDefinitionRow.DefaultValue = "'NDF'"
+            FieldDefinitionRow.DefaultValue = String.Empty
             FieldDefinitionRow.AllowNull = True
             FieldDefinitionRow.IsIdentity = False
             FieldDefinitionRow.InitializeQuery = String.Empty
@@ -194,7 +194,7 @@ Partial Public Class CLS_EBOOKSTRUCT
             FieldDefinitionRow = schemaTable.NewRow
             FieldDefinitionRow.FieldName = "IXKeywords"
             FieldDefinitionRow.SQLTypeName = "nvarchar(500)"
-            FieldDefinitionRow.DefaultValue = "Getdate()"
+            FieldDefinitionRow.DefaultValue = String.Empty
             FieldDefinitionRow.AllowNull = True
             FieldDefinitionRow.IsIdentity = False
             FieldDefinitionRow.InitializeQuery = "NO UPDABLE"
