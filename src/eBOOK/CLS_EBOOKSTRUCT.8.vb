@@ -49,7 +49,7 @@ Partial Public Class CLS_EBOOKSTRUCT
             myData = CType(datbsTable.NewRow(), DatabaseSchemaRow)
 
             myData.FieldName = "numISBN"
-            myData.SQLTypeName = "int"
+            myData.SQLTypeName = "nvarchar"
             myData.DefaultValue = String.Empty
             myData.AllowNull = True
             myData.IsIdentity = False
@@ -169,7 +169,7 @@ Partial Public Class CLS_EBOOKSTRUCT
             myData = CType(datbsTable.NewRow(), DatabaseSchemaRow)
 
             myData.FieldName = "numISBN"
-            myData.SQLTypeName = "int"
+            myData.SQLTypeName = "nvarchar"
             myData.DefaultValue = String.Empty
             myData.AllowNull = True
             myData.IsIdentity = False
