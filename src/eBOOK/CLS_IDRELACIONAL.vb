@@ -33,9 +33,10 @@ Public Class CLS_IDRELACIONAL
 
             CmD.ExecuteNonQuery()
         Catch ex As Exception
-            ' The exception stops here, so the caller carries on and cannot tell the link was not
-            ' saved.
+            ' The message is shown and the exception is passed on, so the caller can tell the link
+            ' was not saved.
             MessageBox.Show("Error: " + ex.Message)
+            Throw
         Finally
             ' CON stays Nothing if the constructor threw, hence the checks.
             If CON IsNot Nothing Then CON.Close()
@@ -72,8 +73,9 @@ Public Class CLS_IDRELACIONAL
 
             CmD.ExecuteNonQuery()
         Catch ex As Exception
-            ' The exception stops here; a failed update shows only the message box.
+            ' A failed update shows the message box and passes the exception on to the caller.
             MessageBox.Show("Error: " + ex.Message)
+            Throw
         Finally
             If CON IsNot Nothing Then CON.Close()
             If CmD IsNot Nothing Then CmD.Dispose()
