@@ -148,7 +148,7 @@ Public Class CLS_PLANTILLA
             End If
 
             'Save page label
-            If result >= 0 AndAlso Not _templatePages Is Nothing AndAlso _templatePages.Length > 0 Then
+            If result >= 0 AndAlso _cveDoc > 0 AndAlso Not _templatePages Is Nothing AndAlso _templatePages.Length > 0 Then
                 Dim page As CLS_TEMPLATEENCPAGES
                 For Each page In _templatePages
                     If Not page Is Nothing Then
@@ -216,7 +216,7 @@ Public Class CLS_PLANTILLA
         getTemplateConf = Nothing
         Try
             Dim SQLStatement As String = n.bv(-423643231) & CVE_DOC
-            Dim oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+            Using oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
             oConn.Open()
             Dim oSQLCMD As New SqlCommand
             oSQLCMD.Connection = oConn
@@ -225,6 +225,7 @@ Public Class CLS_PLANTILLA
             Dim oAdap As New SqlDataAdapter(oSQLCMD)
             oAdap.Fill(aclData)
             getTemplateConf = aclData
+            End Using
         Catch ex As Exception
             MessageBox.Show(n.bv(-423643168) & ex.TargetSite.Name & n.bv(-423682326) & ex.Message, n.bv(-423682332), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -236,7 +237,7 @@ Public Class CLS_PLANTILLA
         getTemplateFieldsInfo = Nothing
         Try
 
-            Dim oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+            Using oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
             oConn.Open()
             Dim oSQLCMD As New SqlCommand
             oSQLCMD.Connection = oConn
@@ -258,6 +259,7 @@ Public Class CLS_PLANTILLA
             adpEncProfile.Fill(ds, n.bv(-423675405))
 
             getTemplateFieldsInfo = ds
+            End Using
 
         Catch ex As Exception
             MessageBox.Show(n.bv(-423643474) & ex.TargetSite.Name & n.bv(-423682326) & ex.Message, n.bv(-423682332), MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -270,7 +272,7 @@ Public Class CLS_PLANTILLA
         getTemplateFieldsInfo = Nothing
         Try
 
-            Dim oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+            Using oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
             oConn.Open()
             Dim oSQLCMD As New SqlCommand
             oSQLCMD.Connection = oConn
@@ -292,6 +294,7 @@ Public Class CLS_PLANTILLA
             adpEncProfile.Fill(ds, n.bv(-423675405))
 
             getTemplateFieldsInfo = ds
+            End Using
 
         Catch ex As Exception
             MessageBox.Show(n.bv(-423643422) & ex.TargetSite.Name & n.bv(-423682326) & ex.Message, n.bv(-423682332), MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -303,7 +306,7 @@ Public Class CLS_PLANTILLA
         GetAllPlantillas = Nothing
         Try
             Dim SQLStatement As String = n.bv(-423643882)
-            Dim oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+            Using oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
             oConn.Open()
             Dim oSQLCMD As New SqlCommand
             oSQLCMD.Connection = oConn
@@ -312,6 +315,7 @@ Public Class CLS_PLANTILLA
             Dim oAdap As New SqlDataAdapter(oSQLCMD)
             oAdap.Fill(aclData)
             GetAllPlantillas = aclData
+            End Using
         Catch ex As Exception
             MessageBox.Show(n.bv(-423643474) & ex.TargetSite.Name & n.bv(-423682326) & ex.Message, n.bv(-423682332), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -321,7 +325,7 @@ Public Class CLS_PLANTILLA
         GetAllDescPlantillas = Nothing
         Try
             Dim SQLStatement As String = n.bv(-423643789)
-            Dim oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+            Using oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
             oConn.Open()
             Dim oSQLCMD As New SqlCommand
             oSQLCMD.Connection = oConn
@@ -330,6 +334,7 @@ Public Class CLS_PLANTILLA
             Dim oAdap As New SqlDataAdapter(oSQLCMD)
             oAdap.Fill(aclData)
             GetAllDescPlantillas = aclData
+            End Using
         Catch ex As Exception
             MessageBox.Show(n.bv(-423643666) & ex.TargetSite.Name & n.bv(-423682326) & ex.Message, n.bv(-423682332), MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
@@ -341,7 +346,7 @@ Public Class CLS_PLANTILLA
         Dim dt As New DataTable
         Try
             tabId = 0
-            Dim oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+            Using oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
             oConn.Open()
             Dim oSQLCMD As New SqlCommand
             oSQLCMD.Connection = oConn
@@ -355,6 +360,7 @@ Public Class CLS_PLANTILLA
                 Return dr(n.bv(-423644022)).ToString.Trim
             End If
             Return String.Empty
+            End Using
         Catch ex As Exception
             MessageBox.Show(n.bv(-423644008) & ex.TargetSite.Name & n.bv(-423682326) & ex.Message, n.bv(-423682332), MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return String.Empty
@@ -365,7 +371,7 @@ Public Class CLS_PLANTILLA
         Dim dt As New DataTable
         Try
 
-            Dim oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+            Using oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
             oConn.Open()
             Dim oSQLCMD As New SqlCommand
             oSQLCMD.Connection = oConn
@@ -375,6 +381,7 @@ Public Class CLS_PLANTILLA
 
             oAdap.Fill(dt)
             Return True
+            End Using
         Catch ex As Exception
             MessageBox.Show(n.bv(-423642354) & ex.TargetSite.Name & n.bv(-423682326) & ex.Message, n.bv(-423682332), MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
@@ -390,7 +397,7 @@ Public Class CLS_PLANTILLA
         Dim dtInfo As New DataTable
 
         Try
-            Dim oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+            Using oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
             oConn.Open()
             cHelp = New SqlCommand
             cHelp.Connection = oConn
@@ -420,6 +427,7 @@ Public Class CLS_PLANTILLA
                     End If
                 End If
             End If
+            End Using
         Catch ex As Exception
             MessageBox.Show(n.bv(-423642244) & ex.TargetSite.Name & n.bv(-423682326) & ex.Message, n.bv(-423682332), MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
@@ -432,7 +440,7 @@ Public Class CLS_PLANTILLA
         getAllVistasfromTemplate = Nothing
         Try
             StrSql = n.bv(-423676465) & TemplateID
-            Dim oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+            Using oConn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
             oConn.Open()
             Dim oSQLCMD As New SqlCommand
             oSQLCMD.Connection = oConn
@@ -441,6 +449,7 @@ Public Class CLS_PLANTILLA
             Dim oAdap As New SqlClient.SqlDataAdapter(oSQLCMD)
             oAdap.Fill(dt)
             Return dt
+            End Using
         Catch ex As Exception
             MessageBox.Show(n.bv(-423642217) & ex.TargetSite.Name & n.bv(-423682326) & ex.Message, n.bv(-423682332), MessageBoxButtons.OK, MessageBoxIcon.Error)
 
