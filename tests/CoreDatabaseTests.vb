@@ -187,6 +187,9 @@ Public Class CoreDatabaseTests
                                 found.SqlStatement = "select 2"
                                 Assert.Equal(1, found.Save())
                                 Assert.Equal("select 2", New CLS_SESS_WS(801).SqlStatement)
+                                Dim spaced = New String("a"c, 3999) & " b"
+                                Assert.True(New CLS_SESS_WS() With {.WSReport_Id = 803, .Chain = spaced, .SqlStatement = "select 1"}.Save() > 0)
+                                Assert.Equal(spaced, CLS_SESS_WS.Find(803).Chain)
                             End Sub)
         Assert.Empty(d.Messages)
     End Sub

@@ -126,8 +126,8 @@ Public Class CLS_SESS_WS
                 _id = CInt(dt.Rows(0)("id"))
                 ' The chunks are joined back in their stored order. An unused chunk reads back as
                 ' empty, so text up to 4000 characters returns as a single piece.
-                _chain = dt.Rows(0)("Chain").ToString.Trim & dt.Rows(0)("Chain_Part2").ToString.Trim & dt.Rows(0)("Chain_Part3").ToString.Trim 'al consultarse el usuario es QAName
-                _sqlStatement = dt.Rows(0)("SqlStatement").ToString.Trim & dt.Rows(0)("SqlStatement_Part2").ToString.Trim & dt.Rows(0)("SqlStatement_Part3").ToString.Trim
+                _chain = (dt.Rows(0)("Chain").ToString & dt.Rows(0)("Chain_Part2").ToString & dt.Rows(0)("Chain_Part3").ToString).Trim 'al consultarse el usuario es QAName
+                _sqlStatement = (dt.Rows(0)("SqlStatement").ToString & dt.Rows(0)("SqlStatement_Part2").ToString & dt.Rows(0)("SqlStatement_Part3").ToString).Trim
                 _actualPrompts = dt.Rows(0)("ActualPrompts").ToString.Trim
                 _filterSelection = dt.Rows(0)("FilterSelection").ToString.Trim
                 _aditionalInfo1 = dt.Rows(0)("AditionalInfo1").ToString.Trim
