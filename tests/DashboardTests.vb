@@ -165,6 +165,8 @@ INSERT INTO ebook.TABLEROCONTROL (viewname, configfile, StoredProcedure, cvearea
         Dim copy As DataRow = db.Table("SELECT * FROM ebook.TABLEROCONTROL WHERE idview = (SELECT MAX(idview) FROM ebook.TABLEROCONTROL)").Rows(0)
         Assert.NotEqual(id, CInt(copy("idview")))
         Assert.Equal({"DSHCOPY copia", "DSHCOPY_CFG2", "SP_SHOWDATA_" & copy("idview").ToString, "ESTATUS"}, {copy("viewname"), copy("configfile"), copy("spname"), copy("estatus")})
+        Dim original As DataRow = db.Table("SELECT * FROM ebook.TABLEROCONTROL WHERE idview = " & id).Rows(0)
+        Assert.Equal({"DSHCOPY", "DSHCOPY_CFG"}, {original("viewname"), original("configfile")})
         Assert.Equal(6, db.Table("SELECT * FROM DSHCOPY_CFG2").Rows.Count)
         Dim dt As DataTable = Quiet(Function() CLS_TABLEROCONTROL.GetTablefromStoredProcedure(CStr(copy("spname"))))
         Assert.Equal(60.0, dt.Select("_ACCOUNTCODE = '5000'")(0)("IMPORTE"))

@@ -468,7 +468,7 @@ Namespace eBook
 
 
             If Me.dtCONFIGURACION_ IsNot Nothing Then
-                ValidaPresentacionDashBoard()
+                If Not ValidaPresentacionDashBoard() Then Return dtAnalisis
                 ObtenDatosStoredProcedure()
                 CrearPresentacionBaseDashBoard()
                 ObtenCamposUnicos()
@@ -490,7 +490,7 @@ Namespace eBook
 
 
             If Me.dtCONFIGURACION_ IsNot Nothing Then
-                ValidaPresentacionDashBoard()
+                If Not ValidaPresentacionDashBoard() Then Return dtAnalisis
                 ObtenDatosStoredProcedure()
                 CrearPresentacionBaseDashBoard()
                 ObtenCamposUnicos()
@@ -523,8 +523,9 @@ Namespace eBook
 
             Catch ex As Exception
                 MessageBox.Show("Error: " & ex.TargetSite.Name.Trim & vbNewLine & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                Return False
             End Try
-            Return Nothing
+            Return True
         End Function
         Private Sub ObtenDatosStoredProcedure()
             Try
@@ -978,7 +979,7 @@ Namespace eBook
                     For Each dcColumn In tbSaldos.Columns
                         Try
                             rowNewData(dcColumn.ColumnName.Trim) = IIf(Not IsDBNull(tbSaldos.Rows(0)(dcColumn.ColumnName.Trim)) AndAlso Not Double.IsNaN(CDbl(tbSaldos.Rows(0)(dcColumn.ColumnName.Trim))), tbSaldos.Rows(0)(dcColumn.ColumnName.Trim), 0)
-                            If Not IsDBNull(tbSaldos.Rows(0)(dcColumn.ColumnName.Trim)) AndAlso IsNumeric(tbSaldos.Rows(0)(dcColumn.ColumnName.Trim)) AndAlso tbDivisor IsNot Nothing AndAlso tbDivisor.Rows.Count > 0 AndAlso Not IsDBNull(tbDivisor.Rows(0)(dcColumn.ColumnName.Trim)) AndAlso IsNumeric(tbDivisor.Rows(0)(dcColumn.ColumnName.Trim)) AndAlso CInt(tbDivisor.Rows(0)(dcColumn.ColumnName.Trim)) <> 0 Then
+                            If Not IsDBNull(tbSaldos.Rows(0)(dcColumn.ColumnName.Trim)) AndAlso IsNumeric(tbSaldos.Rows(0)(dcColumn.ColumnName.Trim)) AndAlso tbDivisor IsNot Nothing AndAlso tbDivisor.Rows.Count > 0 AndAlso Not IsDBNull(tbDivisor.Rows(0)(dcColumn.ColumnName.Trim)) AndAlso IsNumeric(tbDivisor.Rows(0)(dcColumn.ColumnName.Trim)) AndAlso CDbl(tbDivisor.Rows(0)(dcColumn.ColumnName.Trim)) <> 0 Then
                                 rowNewData(dcColumn.ColumnName.Trim & "_PCT") = tbSaldos.Rows(0)(dcColumn.ColumnName.Trim) / tbDivisor.Rows(0)(dcColumn.ColumnName.Trim)
                             Else
                                 rowNewData(dcColumn.ColumnName.Trim & "_PCT") = 0
@@ -1195,7 +1196,7 @@ Namespace eBook
         Public Sub SaveaCopy()
             Dim strSql As String
             Dim strNewConfig As String = String.Empty
-            Dim FrmCopiar As frmCopiarTablero
+            Dim FrmCopiar As frmCopiarTablero = Nothing
             Dim dtisertRelations As DataTable
             Dim bWillModify As Boolean
             Dim idDashBoard As Integer
@@ -1217,9 +1218,9 @@ Namespace eBook
                         rnd = rnd & Rnd2.Next(0, 10)
                     Next
                 End If
-                FrmCopiar.Ttablerocontrol.Text = IIf(Not bWillModify, ModFunciones.sqlEscape(Mid("BASE" & _CVEAREATRABAJO & rnd, 1, 19)), ModFunciones.sqlEscape(Mid(_ARCHIVOCONFIGURACION, 1, 19)))
+                FrmCopiar.Ttablerocontrol.Text = IIf(Not bWillModify, Mid("BASE" & _CVEAREATRABAJO & rnd, 1, 19), Mid(_ARCHIVOCONFIGURACION, 1, 19))
                 FrmCopiar.Ttablerocontrol.ReadOnly = bWillModify
-                FrmCopiar.Tnombre.Text = ModFunciones.sqlEscape(Mid(_NOMBRE & "_" & rnd, 1, 49))
+                FrmCopiar.Tnombre.Text = Mid(_NOMBRE & "_" & rnd, 1, 49)
                 FrmCopiar.ShowDialog()
                 If FrmCopiar.SELECCIONOK Then
                     strNewConfig = FrmCopiar.Ttablerocontrol.Text.Trim
@@ -1227,7 +1228,7 @@ Namespace eBook
                     Dim strNewConfigObj As String = QuoteObjectName(strNewConfig)
                     Dim strNewConfigLit As String = strNewConfigObj.Replace("'", "''")
 
-                    strSql = "update EBOOK.TABLEROCONTROL set ViewName = '" & strNewDashBoard.Replace("'", "''") & "',configfile = '" & strNewConfig.Replace("'", "''") & "' where idview = " & r_IDTABLERO & ";INSERT into EBOOK.TABLEROCONTROL (cveareatrabajo, ViewName, configFile, menu, estatus, tipo, STOREDPROCEDURE,xlspath,xlsformateado,allowzeros,bloquedetalle,vistadetalle,COLUMNANUMDOC,status,tablewspace) (select cveareatrabajo, ViewName, configFile, menu,'ESTATUS', tipo, STOREDPROCEDURE,xlspath,xlsformateado,allowzeros,bloquedetalle,vistadetalle,COLUMNANUMDOC,status,tablewspace from EBOOK.TABLEROCONTROL where idview = " & r_IDTABLERO & " );"
+                    strSql = "INSERT into EBOOK.TABLEROCONTROL (cveareatrabajo, ViewName, configFile, menu, estatus, tipo, STOREDPROCEDURE,xlspath,xlsformateado,allowzeros,bloquedetalle,vistadetalle,COLUMNANUMDOC,status,tablewspace) (select cveareatrabajo, '" & strNewDashBoard.Replace("'", "''") & "', '" & strNewConfig.Replace("'", "''") & "', menu,'ESTATUS', tipo, STOREDPROCEDURE,xlspath,xlsformateado,allowzeros,bloquedetalle,vistadetalle,COLUMNANUMDOC,status,tablewspace from EBOOK.TABLEROCONTROL where idview = " & r_IDTABLERO & " );"
                     strSql = strSql & IIf(Not bWillModify AndAlso strNewConfig.Trim.ToUpper <> _ARCHIVOCONFIGURACION.Trim.ToUpper, "select * into " & strNewConfigObj & " from " & QuoteObjectName(_ARCHIVOCONFIGURACION) & ";", String.Empty)
                     strSql &= vbNewLine
                     strSql &= vbNewLine
@@ -1253,11 +1254,14 @@ Namespace eBook
                     End If
                 End If
 
+                FrmCopiar.Dispose()
                 FrmCopiar = Nothing
 
 
             Catch ex As Exception
                 MessageBox.Show("Error :" & ex.TargetSite.Name & vbNewLine & ex.Message, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Finally
+                If FrmCopiar IsNot Nothing Then FrmCopiar.Dispose()
             End Try
         End Sub
         Private Shared Function QuoteObjectName(ByVal name As String) As String
