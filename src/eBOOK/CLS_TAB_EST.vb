@@ -219,7 +219,7 @@ Public Class CLS_TAB_EST
         Try
             If m_TabId > 0 Then
                 Dim sql As String = "select * from tab_est where tab_id = " & m_TabId
-                Dim Conn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+                Using Conn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
                 Conn.Open()
                 Dim com As New SqlCommand()
                 com.Connection = Conn
@@ -227,6 +227,7 @@ Public Class CLS_TAB_EST
                 com.CommandText = sql
                 Dim adaptador As New SqlDataAdapter(com)
                 adaptador.Fill(dataT)
+                End Using
                 If Not dataT Is Nothing AndAlso dataT.Rows.Count > 0 Then
                     With dataT.Rows(0)
                         m_Clave = .Item(F33xConstants.COL_NAME_CLAVE_ASC_05).ToString().Trim()
@@ -261,7 +262,7 @@ Public Class CLS_TAB_EST
             If m_TabId > 0 Then
                 If m_TabNom.Trim <> String.Empty AndAlso m_Campo1.Trim <> String.Empty Then
                     Dim sql As String = "select " + m_Campo1 + " from " + m_TabNom + " where status = 'A'"
-                    Dim Conn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+                    Using Conn As New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
                     Conn.Open()
                     Dim com As New SqlCommand()
                     com.Connection = Conn
@@ -280,6 +281,7 @@ Public Class CLS_TAB_EST
                             Return True
                         End If
                     End If
+                    End Using
                 Else
                     MessageBox.Show(F33xConstants.MSG_ERROR_TABNOM_OR_CAMPONOM, F33xConstants.LABEL_MESSAGE_SYSTEM, MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 End If
@@ -341,6 +343,7 @@ Public Class CLS_TAB_EST
         Try
             sql = "SELECT tab_id,tabnom, campo1, header1 from tab_est where status = 'A' and tabnom <>'TAB_EST' order by tabnom "
             Conn = New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+            Using Conn
             Conn.Open()
             com = New SqlCommand()
             com.Connection = Conn
@@ -348,6 +351,7 @@ Public Class CLS_TAB_EST
             com.CommandText = sql
             adaptador = New SqlDataAdapter(com)
             adaptador.Fill(dataT)
+            End Using
             GetAyudasTab_Est = dataT
         Catch ex As Exception
             MessageBox.Show(F33xConstants.MSG_ERROR_DURING_DB_OBTENTION + ex.TargetSite.Name + F33xConstants.LABEL_BREAK_MESSAGE + ex.Message, F33xConstants.LABEL_ERROR, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -364,6 +368,7 @@ Public Class CLS_TAB_EST
         Try
             If idAyuda > 0 Then
                 Conn = New SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+                Using Conn
                 Conn.Open()
                 com = New SqlCommand()
                 com.Connection = Conn
@@ -376,6 +381,7 @@ Public Class CLS_TAB_EST
                 com.CommandText = sql
                 adaptador = New SqlDataAdapter(com)
                 adaptador.Fill(dataT)
+                End Using
                 isHelpUsed = dataT
             End If
         Catch ex As Exception
