@@ -555,7 +555,7 @@ Namespace eBook
                                         Case "DATE"
                                             templateString = Replace(templateString,
                                                                      myCtrlSelFiltro.nomFiltro,
-                                                                     "'" & myCtrlSelFiltro.dtpFiltro.Value.ToShortDateString() & "'"
+                                                                     "'" & myCtrlSelFiltro.dtpFiltro.Value.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
                                                                      )
 
                                         Case Else
@@ -711,7 +711,7 @@ Namespace eBook
                                         Case "DATE"
                                             templateString = Replace(templateString,
                                                                      myCtrlSelFiltro.nomFiltro,
-                                                                     "'" & myCtrlSelFiltro.dtpFiltro.Value.ToShortDateString() & "'"
+                                                                     "'" & myCtrlSelFiltro.dtpFiltro.Value.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'"
                                                                      )
 
                                         Case Else

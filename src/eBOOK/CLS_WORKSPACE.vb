@@ -104,6 +104,7 @@ Public Class CLS_WORKSPACE
             Dim dtvar As DataTable = mReport.dtVariables()
             If dtvar IsNot Nothing AndAlso dtvar.Rows.Count > 0 Then
                 frm = New frmFiltros(dtvar)
+                Using frm
                 frm.ShowDialog()
                 If frm.SeleccionOK Then
                     Dim ctrl As CTRL_SELFILTRO
@@ -113,9 +114,9 @@ Public Class CLS_WORKSPACE
                         If ctrl.tipoCampo = "Date" OrElse ctrl.tipoCampo = "DateTime" Then
                             ' Placeholders are matched as the trimmed, upper-cased filter name.
                             ' Replace compares case-sensitively by default, so the stored query
-                            ' must spell them in upper case. The date text follows the machine's
-                            ' short date format.
-                            _query = Replace(_query, ctrl.nomFiltro.Trim.ToUpper, "'" & ctrl.dtpFiltro.Value.ToShortDateString & "'")
+                            ' must spell them in upper case. The date text is written as
+                            ' yyyyMMdd, whatever the machine's date format.
+                            _query = Replace(_query, ctrl.nomFiltro.Trim.ToUpper, "'" & ctrl.dtpFiltro.Value.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'")
                             ' The saved selection text is "label operator value" per filter,
                             ' joined with " AND ". An example is "Amount > 100 AND Name = X".
                             sTagSelections &= IIf(sTagSelections = String.Empty,
@@ -143,6 +144,7 @@ Public Class CLS_WORKSPACE
                 Else
                     Return True
                 End If
+                End Using
             End If
 
             ' The session table is rebuilt first. The base table is rebuilt only when that first
@@ -190,7 +192,7 @@ Public Class CLS_WORKSPACE
         Dim sTagSelections As String = String.Empty
         Try
             If Not mReport Is Nothing Then
-                Dim _frm As New frmInputReportQuestions(mReport, mReport.dtVariables())
+                Using _frm As New frmInputReportQuestions(mReport, mReport.dtVariables())
                 _frm.CTRL_PNLBOOKINFO = CtrlBookInfo 'Aqui le estoy pasando el control que ya está configurado con los libros seleccionados.
                 If SessionId IsNot Nothing AndAlso SessionId.Trim <> String.Empty AndAlso IsNumeric(SessionId) AndAlso CInt(SessionId) > 0 Then
                     _frm.SessionId = SessionId
@@ -248,6 +250,7 @@ Public Class CLS_WORKSPACE
                         Return False
                     End If
                 End If
+                End Using
             Else
                 MessageBox.Show("No existe el reporte asociado a este libro", "Problema", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
@@ -275,7 +278,7 @@ Public Class CLS_WORKSPACE
                 ' cCampoBOC and cCampoTQJ, and it must run before the Replace calls that use them.
                 retdt = reconstructEnc(cadenacmp)
                 NameTable = FindTableName(cMRP, arg1, CInt(arg2))
-                If NameTable Is Nothing Then
+                If String.IsNullOrEmpty(NameTable) Then
                     MessageBox.Show("No existe tabla para machote en la cadena", String.Empty, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Return Nothing
                 Else
@@ -290,7 +293,7 @@ Public Class CLS_WORKSPACE
                     ' Each swap uses the block resolved for its own part name.
                     _sqlstatement01 = Replace(_sqlstatement01, cCampoMRP.ToString.ToUpper, chptr.TAB_ENC)
                     BOOK_RP = FindTableName(cBOC, arg1, CInt(arg2))
-                    If BOOK_RP Is Nothing Then
+                    If String.IsNullOrEmpty(BOOK_RP) Then
                         MessageBox.Show("No existe tabla para encabezado en la cadena", String.Empty, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Return Nothing
                     Else
@@ -303,7 +306,7 @@ Public Class CLS_WORKSPACE
                     End If
                     _sqlstatement01 = Replace(_sqlstatement01, cCampoBOC.ToString.ToUpper, chptr.TAB_ENC)
                     BOOK_RP01 = FindTableName(cTQJ, arg1, CInt(arg2))
-                    If BOOK_RP01 Is Nothing Then
+                    If String.IsNullOrEmpty(BOOK_RP01) Then
                         MessageBox.Show("No existe tabla para conteo organizado en la cadena", String.Empty, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Return Nothing
                     Else

@@ -997,7 +997,7 @@ Namespace eBook
             dtTEMPENC.Clear()
             daENVIOREPORTE.Fill(dtTEMPENC)
 
-            sqlCoreT = "INSERT INTO LOGBLQ (CVE_BLQ, lst_cve_blq, fha_last_acc, iniciales) VALUES ('" & TAB_ENC.Trim & "'," & CVE_BLOQ & ",'" & Now.ToShortDateString & "','" & [GLOBAL].gUsuario.Iniciales & "')"
+            sqlCoreT = "INSERT INTO LOGBLQ (CVE_BLQ, lst_cve_blq, fha_last_acc, iniciales) VALUES ('" & TAB_ENC.Trim & "'," & CVE_BLOQ & ",'" & Now.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "','" & [GLOBAL].gUsuario.Iniciales & "')"
             SqlHelper.ExecuteNonQuery(sqlCoreT, [GLOBAL].CONFIG.CONN_STRING_BOOK)
 
             Application.DoEvents()
