@@ -269,10 +269,10 @@ Partial Public Class CTRL_FILTRO
 
 
     Private Sub txtFiltro_KeyPress(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtFiltro.KeyPress
-        ' Only characters that pass Char.IsNumber get through. That also rejects Backspace, the
-        ' minus sign and separators.
+        ' Only characters that pass Char.IsNumber, control keys such as Backspace, and the minus
+        ' sign get through. Separators are rejected.
         If Me._tipoCampo = "Int" Then
-            If Not Char.IsNumber(e.KeyChar) Then e.Handled = True
+            If Not Char.IsNumber(e.KeyChar) AndAlso Not Char.IsControl(e.KeyChar) AndAlso e.KeyChar <> "-"c Then e.Handled = True
         End If
     End Sub
 
@@ -294,13 +294,18 @@ Partial Public Class CTRL_FILTRO
                     Dim sql As String = "SELECT DISTINCT " & Me._nomCampo & " FROM " & _
                                             IIf(Me._tipoSec = "DE", Me._Tab_Enc, Me._Tab_Det) & _
                                         " WITH (NOLOCK) ORDER BY " & Me._nomCampo
-                    Dim conn As SqlConnection = New SqlConnection(PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK) : conn.Open()
+                    Using conn As SqlConnection = New SqlConnection(PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK)
+                    conn.Open()
                     cmd = New SqlCommand()
                     cmd.Connection = conn
                     cmd.CommandType = CommandType.Text
                     cmd.CommandText = sql
 
-                    Dim da As SqlDataAdapter = New SqlDataAdapter(cmd) : da.Fill(tab)
+                    Using da As SqlDataAdapter = New SqlDataAdapter(cmd)
+                        da.Fill(tab)
+                    End Using
+                    cmd.Dispose()
+                    End Using
 
                     If tab.Rows.Count > 0 Then
                         row = Funciones.ayudaF4x_(tab, String.Empty, "Ayuda: " & Me._descCampos, Me._nomCampo, Me._descCampos, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty, String.Empty)
@@ -322,6 +327,8 @@ Partial Public Class CTRL_FILTRO
 
             End If
         Catch ex As Exception
+            MessageBox.Show("Error en la función: " & ex.TargetSite.Name & vbCrLf & _
+                            "Error : " & ex.Message, "Mensaje de error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
     ''' <summary>
