@@ -233,6 +233,14 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub ChainEntriesAfterACommaAndSpaceNameTheirBooks()
+        Dim info As New CTRL_REPORTBOOKSINFO("NB-00" & promptBook & ", NT-01" & promptBook, New Panel())
+        Dim d = Dialogs.Run(Sub() info.addControl())
+        Assert.Empty(d.Messages)
+        Assert.Equal({promptBook, promptBook}, info.BOOKS.Rows.Cast(Of System.Data.DataRow).Select(Function(r) CInt(r("Nro_Book_Ctrl"))))
+    End Sub
+
+    <Fact>
     Public Sub DialogWithoutReportOrQueryOnlyTellsSo()
         Dim a As New frmInputReportQuestions(Nothing, Nothing)
         Dim b As New frmInputReportQuestions(New CLS_Reportes(), Nothing)

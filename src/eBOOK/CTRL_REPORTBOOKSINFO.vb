@@ -77,9 +77,9 @@ Public Class CTRL_REPORTBOOKSINFO
                         If Not strNroBloque Is Nothing AndAlso strNroBloque.Trim <> String.Empty Then
                             ' The number is read from the sixth character on, so the five before
                             ' it are skipped. For "NB-0012" the block is 12.
-                            If InStr(strNroBloque.Trim, "NB-") > 0 AndAlso strNroBloque.Length > 5 _
-                                    AndAlso Mid(strNroBloque, 6).Trim <> String.Empty _
-                                    AndAlso IsNumeric(Mid(strNroBloque, 6)) Then
+                            If InStr(strNroBloque.Trim, "NB-") > 0 AndAlso strNroBloque.Trim.Length > 5 _
+                                    AndAlso Mid(strNroBloque.Trim, 6).Trim <> String.Empty _
+                                    AndAlso IsNumeric(Mid(strNroBloque.Trim, 6)) Then
                                 Dim block As Integer = CType(Mid(strNroBloque.Trim, 6), Integer)
                                 dtBloque = New eBook.CLS_BLOQUE(block)
                                 ' Each NB entry overwrites the label, so the last one is shown.
@@ -92,10 +92,10 @@ Public Class CTRL_REPORTBOOKSINFO
                                 dr("Name_Book_Ctrl") = dtBloque.DES_BLOQ
                                 dr("modBook") = True
                                 Me.dtBooks.Rows.Add(dr)
-                            ElseIf InStr(strNroBloque.Trim, "NT-") > 0 AndAlso strNroBloque.Length > 5 _
-                                AndAlso Mid(strNroBloque, 6).Trim <> String.Empty Then
+                            ElseIf InStr(strNroBloque.Trim, "NT-") > 0 AndAlso strNroBloque.Trim.Length > 5 _
+                                AndAlso Mid(strNroBloque.Trim, 6).Trim <> String.Empty Then
                                 ' For example, "NT-0112/15/7" yields blocks 12, 15 and 7.
-                                Dim arrMods As String() = Split(Mid(strNroBloque, 6), "/")
+                                Dim arrMods As String() = Split(Mid(strNroBloque.Trim, 6), "/")
                                 If arrMods.Length > 0 Then
                                     Dim strNroMod As String
                                     For Each strNroMod In arrMods
