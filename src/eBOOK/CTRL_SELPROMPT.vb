@@ -129,6 +129,7 @@ Public Class CTRL_SELPROMPT
                 If sender.text.trim <> String.Empty Then
                     If Not mHELP.ExisteenAyuda(sender.Text.Trim) Then
                         MessageBox.Show("El valor no concuerda con ninguno en la tabla.", "Sec", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                        e.Cancel = True
                         sender.Focus()
                     Else
                         'Llamar al evento para afectar a los demas controles
