@@ -289,6 +289,7 @@ Public Class BookTests
         Assert.Empty(d.Messages)
         Assert.True(ok)
         Assert.True(chkifTableExists("W7R_ENC_TS"))
+        Assert.False(chkifTableExists("W7R_ENC"))
         Assert.Equal({"10|10||||||" & b.CVE_BLOQ & "|N|TS|cable", "20|10|80|90|100|110||" & b.CVE_BLOQ & "|N|TS|tubo"},
                      db.Table("SELECT * FROM W7R_ENC_TS ORDER BY ItemId").Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)))
         ' a second rebuild replaces the table; a query that fails leaves False
@@ -336,7 +337,7 @@ Public Class BookTests
                                 insertGroupsBook(dt, "W7M_GRP", 711)
                             End Sub)
         Assert.Equal({"711|TS|P1|Col'A|2", "711|TS|P2|ColB|2"}, Col("SELECT CVE_BLOQ || '|' || INIC || '|' || TabPass_Id || '|' || MapColumn_Name || '|' || status_check FROM W7M_PASS ORDER BY ItemId"))
-        Assert.Equal({"P1|C1|1|2", "P2|C2|2|2"}, Col("SELECT TabPuess_Id || '|' || Category_Id || '|' || TabPuess_Name || '|' || status_check FROM W7M_PUESS ORDER BY ItemId"))
+        Assert.Equal({"P1|C1|1|2", "P2|C2|2|2"}, Col("SELECT TabPuess_Id || '|' || Category_Id || '|' || MapColumn_SequenceNum || '|' || status_check FROM W7M_PUESS ORDER BY ItemId"))
         Assert.Equal({"P1|X1|Uno|2", "P2|X2|Dos|2"}, Col("SELECT codigo || '|' || Codigo1 || '|' || descripcion || '|' || status_check FROM W7M_GRP ORDER BY ItemId"))
 
         ' update: existing keys are rewritten, new keys are added
@@ -348,7 +349,7 @@ Public Class BookTests
                                             updateGroupsBook(dt, "W7M_GRP", 711)
                                         End Sub).Messages)
         Assert.Equal({"P1|Nueva|2", "P2|ColB|2", "P3|ColB|1"}, Col("SELECT TabPass_Id || '|' || MapColumn_Name || '|' || status_check FROM W7M_PASS ORDER BY ItemId"))
-        Assert.Equal({"P1|C9", "P2|C2", "P3|C2"}, Col("SELECT TabPuess_Id || '|' || Category_Id FROM W7M_PUESS ORDER BY ItemId"))
+        Assert.Equal({"P1|C9|1", "P2|C2|2", "P3|C2|2"}, Col("SELECT TabPuess_Id || '|' || Category_Id || '|' || MapColumn_SequenceNum FROM W7M_PUESS ORDER BY ItemId"))
         Assert.Equal({"P1|Uno bis", "P2|Dos", "P3|Dos"}, Col("SELECT codigo || '|' || descripcion FROM W7M_GRP ORDER BY ItemId"))
 
         ' delete: only rows with status_check 2

@@ -91,7 +91,7 @@ Public Module ModFunciones
     Public Function chkifTableExists(ByVal table_name As String) As Boolean
         Try
             Dim count As Integer
-            count = LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteScalar("select count(*) from Tempdb.dbo.sysobjects where [name] like '%" & sqlEscape(table_name) & "%'", PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK)
+            count = LORVAVEX.PROCNASA.DataAccess.SqlHelper.ExecuteScalar("select count(*) from Tempdb.dbo.sysobjects where id = object_id('tempdb.." & sqlEscape(table_name) & "')", PROCNASA.GLOBAL.CONFIG.CONN_STRING_BOOK)
             If count > 0 Then
                 Return True
             Else
@@ -159,6 +159,8 @@ Public Module ModFunciones
         Catch ex As Exception
             MessageBox.Show("Rutina=createTables" & Chr(13) & "Error:" & ex.TargetSite.Name & Chr(13) & ex.Message, "Mensaje del sistema", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
+        Finally
+            If Not con_temp Is Nothing Then con_temp.Dispose()
         End Try
     End Function
 
@@ -196,6 +198,8 @@ Public Module ModFunciones
             Return String.Empty
         Catch ex As Exception
             MessageBox.Show("Rutina=ModifyQuery" & Chr(13) & "Error:" & ex.TargetSite.Name & Chr(13) & ex.Message, "Mensaje del sistema", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        Finally
+            frmMR.Dispose()
         End Try
     End Function
 
@@ -221,7 +225,7 @@ Public Module ModFunciones
     Public Sub insertTabPuessBook(ByVal dtTabPass As DataTable, ByVal tableName As String, ByVal bookCode As Integer)
         Dim drTabPass As DataRow
         Dim i As Integer
-        Dim newBookConcat As String = "CVE_BLOQ,INIC,TabPuess_Id,Category,Category_Id,TabPuess_Name"
+        Dim newBookConcat As String = "CVE_BLOQ,INIC,TabPuess_Id,Category,Category_Id,MapColumn_SequenceNum"
         Try
             'insert columns TabPass in BookActual
             If dtTabPass.Rows.Count > 0 Then
@@ -264,7 +268,7 @@ Public Module ModFunciones
         Dim drTabPass As DataRow
         Dim i As Integer
         Dim sqlstr As String
-        Dim newBookConcat As String = "CVE_BLOQ,INIC,TabPuess_Id,Category,Category_Id,TabPuess_Name"
+        Dim newBookConcat As String = "CVE_BLOQ,INIC,TabPuess_Id,Category,Category_Id,MapColumn_SequenceNum"
         Try
             'insert columns in BookActual
             If dtTabPass.Rows.Count > 0 Then

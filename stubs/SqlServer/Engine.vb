@@ -97,10 +97,10 @@ Namespace SqlStandIn
             Db = New SqliteConnection("Data Source=:memory:")
             Db.Open()
             Exec("CREATE TABLE __procs (name TEXT COLLATE NOCASE PRIMARY KEY)")
-            Exec("CREATE VIEW sysobjects AS SELECT name COLLATE NOCASE AS name, CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS xtype, " &
+            Exec("CREATE VIEW sysobjects AS SELECT rowid AS id, name COLLATE NOCASE AS name, CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS xtype, " &
                  "CASE type WHEN 'table' THEN 'U' ELSE 'V' END AS type FROM sqlite_master " &
                  "WHERE type IN ('table','view') AND name NOT LIKE 'sqlite%' AND name NOT IN ('__procs','sysobjects') " &
-                 "UNION ALL SELECT name, 'P', 'P' FROM __procs")
+                 "UNION ALL SELECT -rowid, name, 'P', 'P' FROM __procs")
             ' INFORMATION_SCHEMA.TABLES / .VIEWS (the tokenizer names them INFORMATION_SCHEMA_TABLES / _VIEWS)
             Exec("CREATE VIEW INFORMATION_SCHEMA_TABLES AS SELECT 'MINETRA' AS TABLE_CATALOG, 'dbo' AS TABLE_SCHEMA, name COLLATE NOCASE AS TABLE_NAME, " &
                  "CASE type WHEN 'table' THEN 'BASE TABLE' ELSE 'VIEW' END AS TABLE_TYPE FROM sqlite_master " &

@@ -476,14 +476,14 @@ Namespace SqlStandIn
                                 t.RemoveRange(i, m - i + 1) : t.InsertRange(i, nt)
                             End If
                         End If
-                    Case "OBJECT_ID" ' OBJECT_ID('[s].[name]') -> (SELECT 1 FROM sysobjects WHERE name = 'name'), or NULL
+                    Case "OBJECT_ID" ' OBJECT_ID('[s].[name]') -> (SELECT id FROM sysobjects WHERE name = 'name'), or NULL
                         If Nx(t, i + 1, "(") AndAlso i + 2 < t.Count AndAlso t(i + 2).Kind = TK.Str Then
                             Dim m = Match(t, i + 1)
                             Dim nm = t(i + 2).Text
                             Dim parts = Tokenize(nm).Where(Function(x) x.IsName).ToList()
                             If parts.Count > 0 Then nm = parts(parts.Count - 1).Text
                             t.RemoveRange(i, m - i + 1)
-                            t.InsertRange(i, {Op("(", k.Sp), W("SELECT"), New Tok(TK.Num, "1"), W("FROM"), W("sysobjects"), W("WHERE"), W("name"), Op("="), New Tok(TK.Str, nm), Op(")")})
+                            t.InsertRange(i, {Op("(", k.Sp), W("SELECT"), W("id"), W("FROM"), W("sysobjects"), W("WHERE"), W("name"), Op("="), New Tok(TK.Str, nm), Op(")")})
                         End If
                     Case "LEFT" ' LEFT(s,n) -> substr(s,1,n)
                         If Nx(t, i + 1, "(") Then
