@@ -114,6 +114,7 @@ Public Class frmFiltros
             End If
 
         Catch exc As Exception
+            m_bln_Confirmar = False
             MessageBox.Show("Error de aplicación : " & exc.TargetSite.Name & " - " & exc.Message, "Atención", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
         End Try
     End Sub
@@ -172,11 +173,13 @@ Public Class frmFiltros
     Private Sub btnAceptar_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnAceptar.Click
 
         If Validar() = True Then
-            GenerarSelUsrFiltro()
-            ' Set only after the values are written, so callers should read the table only when
-            ' SeleccionOK is True.
             m_bln_Confirmar = True
-            Close()
+            GenerarSelUsrFiltro()
+            ' Cleared again if writing the values fails, so callers should read the table only when
+            ' SeleccionOK is True.
+            If m_bln_Confirmar Then
+                Close()
+            End If
 
         Else
             MessageBox.Show("Los datos son inconsistentes", "Consulta Plástica", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Exclamation)
