@@ -219,7 +219,7 @@ Public Class frmInputReportQuestions
                             ' Table replacements run before the simulated click, so processing
                             ' sees the books already updated.
                             Me.CTRL_PNLBOOKPROMPTS.ExecuteBookTableReplacements(False)
-                            Me.Button1.PerformClick()
+                            Me.ProcessInputData(Me.Button1, System.EventArgs.Empty)
                         End If
 
                     Else
@@ -700,7 +700,7 @@ Public Class frmInputReportQuestions
                 REM validar que el contenido modificado sea distinto al contenido base
                 If (Not (Me.m_strReportQuery.Trim().ToUpper() = DirectCast(sender, CTRL_PNLBOOKPROMPTS).MODIFYQUERY.Trim().ToUpper())) Then
                     REM Reemplazar el resultado de la consulta generada...
-                    Me.m_strReportQuery = DirectCast(sender, CTRL_PNLBOOKPROMPTS).MODIFYQUERY.Trim().ToUpper()
+                    Me.m_strReportQuery = DirectCast(sender, CTRL_PNLBOOKPROMPTS).MODIFYQUERY.Trim()
                 End If
             End If
         Catch ex As Exception
