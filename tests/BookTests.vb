@@ -3,7 +3,7 @@ Imports System.Windows.Forms
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook
 Imports LORVAVEX.PROCNASA.GLOBAL
 
-''' <summary>Books, work areas and the filter dialog (issue 7) against the SQL Server stand-in, with rows each test writes.</summary>
+''' <summary>Books, work areas and the filter dialog against the SQL Server stand-in, with rows each test writes.</summary>
 <Collection("Database")>
 Public Class BookTests
     Private ReadOnly db As Db
@@ -460,7 +460,7 @@ Public Class BookTests
         Assert.False(IO.File.Exists(IO.Path.Combine(Environment.CurrentDirectory, "ReportesXML", "TEMPORAL_REP.XML")))
     End Sub
 
-    ' ---------------------------------------------------------------- pure helpers (issue 4)
+    ' ---------------------------------------------------------------- pure helpers
 
     <Fact>
     Public Sub SoloNumerosLetsDigitsControlKeysAndOneDecimalPointThrough()

@@ -2,7 +2,7 @@ Imports LORVAVEX.MINETRA.CoreFoundation.eBook
 Imports System.Windows.Forms
 Imports LORVAVEX.PROCNASA.GLOBAL
 
-''' <summary>The first database jobs (issue 5) against the SQL Server stand-in, with rows each test writes.</summary>
+''' <summary>Core database jobs against the SQL Server stand-in, with rows each test writes.</summary>
 <Collection("Database")>
 Public Class CoreDatabaseTests
     Private ReadOnly db As Db

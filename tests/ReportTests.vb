@@ -1,7 +1,7 @@
 Imports System.Windows.Forms
 Imports LORVAVEX.MINETRA.CoreFoundation.eBook
 
-''' <summary>Reports, report prompts and the report-parameter dialog (issue 6) against the SQL Server stand-in.</summary>
+''' <summary>Reports, report prompts and the report-parameter dialog against the SQL Server stand-in.</summary>
 <Collection("Database")>
 Public Class ReportTests
     Private ReadOnly db As Db

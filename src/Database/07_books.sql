@@ -1,4 +1,4 @@
--- Books (issue 7): a template's views (the work-area filters), its fields, and the book access log.
+-- Books: a template's views (the work-area filters), its fields, and the book access log.
 
 -- One row per filter of a work-area book's stored query (DOC_VIEWS.CVE_DOC = BLOCK.field_no) or
 -- per view of a template (= BLOCK.CVE_DOC). Valor receives the value typed in the filter dialog.
