@@ -21,8 +21,6 @@ Public Class CLS_IDRELACIONAL
             CmD = New SqlCommand
             CmD.Connection = CON
 
-            Dim Tiempo_Comando As Integer = CmD.Connection.ConnectionTimeout
-
             ' Ninety-nine seconds for the procedure to run, separate from the connection timeout.
             CmD.CommandTimeout = 99
             CmD.CommandText = "sp_guardar_idrelacional"
@@ -60,8 +58,6 @@ Public Class CLS_IDRELACIONAL
 
             CmD = New SqlCommand
             CmD.Connection = CON
-
-            Dim Tiempo_Comando As Integer = CmD.Connection.ConnectionTimeout
 
             CmD.CommandTimeout = 99
             CmD.CommandText = "sp_actualizar_idrelacional"
