@@ -1254,8 +1254,6 @@ Namespace eBook
                     End If
                 End If
 
-                FrmCopiar.Dispose()
-                FrmCopiar = Nothing
 
 
             Catch ex As Exception
