@@ -41,7 +41,7 @@ Public Class TemplateTests
             Dim pnl As New Panel
             frm.Controls.Add(pnl)
             frm.Show()
-            Dim f As New CLS_TEMPLATEFILTERS With {.TEMPLATEID = 901, .FILTERSELECTION = "Amount > 100", .FILTERDESCRIPTION = "Big amounts",
+            Dim f As New CLS_TEMPLATEFILTERS With {.TEMPLATEID = 901, .FILTERSELECTION = "Amount > 100", .FILTERDESCRIPTION = "Big amounts", .MODIFIEDQUERY = True,
                 .FILTERCOLLECTION = {Condition(pnl, "Amount", "Importe", "NUMERIC", 0, ">", "100"), Condition(pnl, "Client", "Cliente", "STRING", 1, "=", "ACME", True)}}
             Dim id As Integer
             Dim d = Dialogs.Run(Sub() id = f.save())
@@ -56,6 +56,7 @@ Public Class TemplateTests
             Assert.Empty(d.Messages)
             Assert.Equal(901, loaded.TEMPLATEID)
             Assert.Equal("Big amounts", loaded.FILTERDESCRIPTION)
+            Assert.True(loaded.MODIFIEDQUERY)
             pnl.Controls.Clear()
             For Each c In loaded.FILTERCOLLECTION
                 c.pnlAreaTrabajo = pnl
@@ -67,17 +68,21 @@ Public Class TemplateTests
 
             ' Saved again unchanged, the conditions come back as they were.
             loaded.FILTERSELECTION = "Amount > 200"
+            loaded.FILTERDESCRIPTION = "Bigger amounts"
             d = Dialogs.Run(Sub() Assert.Equal(id, CInt(loaded.save())))
             Assert.Empty(d.Messages)
             Dim det = CLS_TEMPLATEFILTERS.getFilterDetail(id)
             Assert.Equal(2, det.Rows.Count)
             Assert.Equal({"_FILTRO_0", "Amount", "Importe", "DE", "NUMERIC", ">", "100"},
                          {"FilterId", "nomCampo", "Campo", "tipoSec", "tipoCampo", "Operador", "Valor"}.Select(Function(n) det.Rows(0)(n).ToString()).ToArray())
-            Assert.Equal("Amount > 200", CLS_TEMPLATEFILTERS.getFilterEnc(id).Rows(0)("FilterSelection"))
+            Dim enc = CLS_TEMPLATEFILTERS.getFilterEnc(id).Rows(0)
+            Assert.Equal({"Amount > 200", "Bigger amounts", "True"}, {enc("FilterSelection").ToString(), enc("FilterDescription").ToString(), enc("modifiedQuery").ToString()})
             Assert.Contains(id, CLS_TEMPLATEFILTERS.getAllFilters(901).Rows.Cast(Of DataRow).Select(Function(r) CInt(r("ID"))))
             Assert.Contains(id, CLS_TEMPLATEFILTERS.getAllFilters().Rows.Cast(Of DataRow).Select(Function(r) CInt(r("ID"))))
 
             Assert.True(CLS_TEMPLATEFILTERS.deletelogic(id) >= 2)
+            Assert.DoesNotContain(id, CLS_TEMPLATEFILTERS.getAllFilters(901).Rows.Cast(Of DataRow).Select(Function(r) CInt(r("ID"))))
+            Assert.DoesNotContain(id, CLS_TEMPLATEFILTERS.getAllFilters().Rows.Cast(Of DataRow).Select(Function(r) CInt(r("ID"))))
             Assert.Equal(3, CInt(Scalar("SELECT SUM(CAST(deleted AS INT)) FROM (SELECT deleted FROM TemplateFilters_Enc WHERE num_Doc = " & id & " UNION ALL SELECT deleted FROM TemplateFilters_Det WHERE num_Doc = " & id & ") x")))
         End Using
     End Sub
@@ -101,16 +106,17 @@ Public Class TemplateTests
     <Fact>
     Public Sub FilterStringAsksTheMarkedValues()
         Dim id = WriteFilter("Ask client", "", 0, "'_FILTRO_0', 'Y', 'Importe', 'Amount', 'NUMERIC', 'DE', '>', '100', 0",
-                                                  "'_FILTRO_1', 'O', 'Cliente', 'Client', 'STRING', 'DE', '=', '', 1")
+                                                  "'_FILTRO_1', 'O', 'Cliente', 'Client', 'STRING', 'DE', '=', '', 1",
+                                                  "'_FILTRO_2', 'Y', 'Cantidad', 'Qty', 'Int', 'DE', '>=', '5', 0")
         Dim text As String = Nothing
         Dialogs.Run(Sub() text = CLS_TEMPLATEFILTERS.getTemplateFilterString(id),
                     Sub(f As Form)
                         f.Controls.Find("txtFiltro", True).Single().Text = "ACME"
                         CType(f.Controls.Find("Button1", True)(0), Button).PerformClick()
                     End Sub)
-        Assert.Equal("Amount >'100' or Client ='ACME'", text)
+        Assert.Equal("Amount >'100' or Client ='ACME' AND Qty >= '5'", text)
         Dim params As New ArrayList From {"ZETA"}
-        Assert.Equal("Amount >'100' or Client ='ZETA'", CLS_TEMPLATEFILTERS.getTemplateFilterString(id, params))
+        Assert.Equal("Amount >'100' or Client ='ZETA' AND Qty >= '5'", CLS_TEMPLATEFILTERS.getTemplateFilterString(id, params))
         Dialogs.Run(Sub() text = CLS_TEMPLATEFILTERS.getTemplateFilterString(id, Nothing),
                     Sub(f As Form) CType(f.Controls.Find("btnCancelar", True)(0), Button).PerformClick())
         Assert.Equal("", text)
@@ -126,6 +132,15 @@ Public Class TemplateTests
                         CType(f.Controls.Find("Button1", True)(0), Button).PerformClick()
                     End Sub)
         Assert.Equal("Client = 'O''Hara' AND Amount > 5", text)
+        Assert.Equal("Client = 'O''Hara' AND Amount > 5", CLS_TEMPLATEFILTERS.getTemplateFilterString(id, New ArrayList From {"O'Hara"}))
+        ' A field of another type gets its typed value quoted too.
+        Dim qty = WriteFilter("Edited qty", "Qty > _FILTRO_0", 1, "'_FILTRO_0', 'Y', 'Cantidad', 'Qty', 'Int', 'DE', '>', '', 1")
+        Dialogs.Run(Sub() text = CLS_TEMPLATEFILTERS.getTemplateFilterString(qty),
+                    Sub(f As Form)
+                        f.Controls.Find("txtFiltro", True).Single().Text = "5"
+                        CType(f.Controls.Find("Button1", True)(0), Button).PerformClick()
+                    End Sub)
+        Assert.Equal("Qty > '5'", text)
         ' Nothing asked: the saved text as it is.
         Dim plain = WriteFilter("Edited fixed", "Amount > 7", 1, "'_FILTRO_0', 'Y', 'Importe', 'Amount', 'NUMERIC', 'DE', '>', '7', 0")
         Assert.Equal("Amount > 7", CLS_TEMPLATEFILTERS.getTemplateFilterString(plain))

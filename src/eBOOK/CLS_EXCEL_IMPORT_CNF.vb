@@ -116,9 +116,8 @@ Public Class CLS_EXCEL_IMPORT_CNF
                 Exit Sub
             End If
 
-            ' This sorts by CNF_CODE as the column is stored. getConfigInfo instead sorts by
-            ' CNF_CODE cast to int.
-            query = "SELECT * FROM EXCEL_IMPORT_CNF WHERE TEMPLATE_CODE = " & templatecode & " AND BOOK_CODE = " & myBookCode & " ORDER BY CNF_CODE"
+            ' This sorts by CNF_CODE cast to int, as getConfigInfo does.
+            query = "SELECT * FROM EXCEL_IMPORT_CNF WHERE TEMPLATE_CODE = " & templatecode & " AND BOOK_CODE = " & myBookCode & " ORDER BY CAST(CNF_CODE as int)"
 
             myData.SetDataAdapter_(query)
             ' Filling a second named table in the same DataSet keeps the "TEMPLATE" result

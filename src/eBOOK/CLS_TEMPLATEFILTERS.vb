@@ -179,7 +179,8 @@ Namespace eBook
                             If encTable.Trim() <> String.Empty AndAlso detTable.Trim() <> String.Empty Then
                                 script = "SELECT ID FROM [dbo]." & encTable & " WHERE num_Doc = " & _filter_Id & ";"
                                 script = script & "UPDATE [dbo].[" & encTable & "] SET dateModified = GETDATE(),modifyUser ='" & userName &
-                                "',FilterSelection='" & sqlEscape(Mid(_filterSelection, 1, 4000)) & "',modifiedQuery=" &
+                                "',FilterSelection='" & sqlEscape(Mid(_filterSelection, 1, 4000)) & "',FilterDescription='" &
+                                    Mid(_filterDescription, 1, 1000).Replace("'", "''") & "',modifiedQuery=" &
                                     IIf(_modifiedQuery, "1", "0") & " WHERE num_Doc = " & _filter_Id & " AND ISNULL([deleted], 0) = 0" & vbNewLine &
                                     "SET XACT_ABORT ON" & vbNewLine
                                 script = script & " DELETE FROM [dbo]." & detTable & " WHERE num_Doc = " & _filter_Id & ";"
@@ -229,6 +230,7 @@ Namespace eBook
                     End If
                     _filterSelection = dtTemplateFilter.Rows(0)("FilterSelection").ToString().Trim()
                     _filterDescription = dtTemplateFilter.Rows(0)("FilterDescription").ToString().Trim()
+                    _modifiedQuery = Not IsDBNull(dtTemplateFilter.Rows(0)("modifiedQuery")) AndAlso CBool(dtTemplateFilter.Rows(0)("modifiedQuery"))
 
                     _filterCollection = getFilterCollection(_filter_Id)
                 Else
@@ -337,7 +339,7 @@ Namespace eBook
                 If Not CONFIG Is Nothing AndAlso CONFIG.CONN_STRING_BOOK.Trim() <> String.Empty Then
                     myTemplateEnc = getEncTableName()
                     If Not myTemplateEnc Is Nothing AndAlso myTemplateEnc.Trim() <> String.Empty Then
-                        Dim script As String = "SELECT ID,FilterDescription FROM [dbo].[" & myTemplateEnc & "]"
+                        Dim script As String = "SELECT ID,FilterDescription FROM [dbo].[" & myTemplateEnc & "] WHERE ISNULL([deleted], 0) = 0"
 
                         Return SqlHelper.ExecuteDatatable(script, CONFIG.CONN_STRING_BOOK)
                     Else
@@ -357,7 +359,7 @@ Namespace eBook
                 If Not CONFIG Is Nothing AndAlso CONFIG.CONN_STRING_BOOK.Trim() <> String.Empty Then
                     myTemplateEnc = getEncTableName()
                     If Not myTemplateEnc Is Nothing AndAlso myTemplateEnc.Trim() <> String.Empty Then
-                        Dim script As String = "SELECT ID,FilterDescription FROM [dbo].[" & myTemplateEnc & "] WHERE num_doc='" & template_id & "' OR template_id='" & template_id & "'"
+                        Dim script As String = "SELECT ID,FilterDescription FROM [dbo].[" & myTemplateEnc & "] WHERE (num_doc='" & template_id & "' OR template_id='" & template_id & "') AND ISNULL([deleted], 0) = 0"
 
                         Return SqlHelper.ExecuteDatatable(script, CONFIG.CONN_STRING_BOOK)
                     Else
@@ -561,7 +563,7 @@ Namespace eBook
                                         Case Else
                                             templateString = Replace(templateString,
                                                                      myCtrlSelFiltro.nomFiltro,
-                                                                     myCtrlSelFiltro.txtFiltro.Text.Trim()
+                                                                     "'" & myCtrlSelFiltro.txtFiltro.Text.Trim().Replace("'", "''") & "'"
                                                                      )
                                     End Select
                                 Next
@@ -696,7 +698,7 @@ Namespace eBook
                         If myFrmTemplateFilter.DialogResult = DialogResult.OK Then
                             'Sets members of filter.
                             If Not IsDBNull(myDtEnc.Rows(0)("modifiedQuery")) AndAlso CBool(myDtEnc.Rows(0)("modifiedQuery")) = True Then
-                                templateString = myDtEnc.Rows(0)("FilterSelection").ToString().Trim()
+                                templateString = replaceParams(myDtEnc.Rows(0)("FilterSelection").ToString().Trim(), myDt)
                                 For Each myCtrlSelFiltro In myFrmTemplateFilter.pnlDetalle.Controls
                                     Select Case myCtrlSelFiltro.tipoCampo.Trim().ToUpper()
                                         Case "STRING", "NUMERIC"
@@ -717,7 +719,7 @@ Namespace eBook
                                         Case Else
                                             templateString = Replace(templateString,
                                                                      myCtrlSelFiltro.nomFiltro,
-                                                                     myCtrlSelFiltro.txtFiltro.Text.Trim()
+                                                                     "'" & myCtrlSelFiltro.txtFiltro.Text.Trim().Replace("'", "''") & "'"
                                                                      )
                                     End Select
                                 Next
@@ -766,7 +768,7 @@ Namespace eBook
                         End If
                     Else
                         If Not IsDBNull(myDtEnc.Rows(0)("modifiedQuery")) AndAlso CBool(myDtEnc.Rows(0)("modifiedQuery")) = True Then
-                            Return myDtEnc.Rows(0)("FilterSelection").ToString().Trim()
+                            Return replaceParams(myDtEnc.Rows(0)("FilterSelection").ToString().Trim(), myDt)
                         Else
                             For Each myDataRow In myDt.Rows
                                 myStrFiltro = armaFiltro(
@@ -786,6 +788,23 @@ Namespace eBook
             Catch er As Exception
                 MessageBox.Show("Error in:" & er.TargetSite.Name & vbNewLine & "Description:" & er.Message, "Exception", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
+        End Function
+
+        'Puts each value passed as a parameter in its placeholder of an edited query, as the window does with the typed values.
+        Private Shared Function replaceParams(ByVal templateString As String, ByVal myDt As DataTable) As String
+            For Each myDataRow As DataRow In myDt.Select(String.Empty, String.Empty, DataViewRowState.ModifiedCurrent)
+                Select Case myDataRow("tipoCampo").ToString().Trim().ToUpper()
+                    Case "STRING", "NUMERIC"
+                        templateString = Replace(templateString, myDataRow("FilterId").ToString().Trim(),
+                                                 "'" & myDataRow("Valor").ToString().Trim().Replace("'", "''") & IIf(myDataRow("Operador").ToString().Trim() = "LIKE", "%'", "'"))
+                    Case "DATE"
+                        templateString = Replace(templateString, myDataRow("FilterId").ToString().Trim(),
+                                                 "'" & CDate(myDataRow("Valor")).ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'")
+                    Case Else
+                        templateString = Replace(templateString, myDataRow("FilterId").ToString().Trim(), "'" & myDataRow("Valor").ToString().Trim().Replace("'", "''") & "'")
+                End Select
+            Next
+            Return templateString
         End Function
 
         Private Shared Function armaFiltro(ByVal campo As String, ByVal nomCampo As String, ByVal operador As String, ByVal valor As String) As String
@@ -810,7 +829,7 @@ Namespace eBook
                             End If
                             cadena = cadena & nomCampo.ToString().Trim() & " " & operador.ToString().Trim() & " '" & valor.ToString().Trim() & "'"
                         Case Else
-                            cadena = cadena & nomCampo.ToString().Trim() & " " & operador.ToString().Trim() & " " & valor.ToString().Trim()
+                            cadena = cadena & nomCampo.ToString().Trim() & " " & operador.ToString().Trim() & " '" & valor.ToString().Trim().Replace("'", "''") & "'"
                     End Select
                 End If
                 retVal = cadena

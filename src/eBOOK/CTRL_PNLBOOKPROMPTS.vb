@@ -167,6 +167,8 @@ Public Class CTRL_PNLBOOKPROMPTS
             Dim strPromptValUsed As String = String.Empty
             Dim templateBookId As Integer = 0
             Dim tmpDtBooks As DataTable = Me.mDTBooks.Copy
+            'Cada corrida parte de la consulta original del reporte
+            Me.MODQUERY = Me.mReportQuery
 
             '1.- Recorremos los prompts para obtener los rangos a Buscar
             For Each ctrl As System.Windows.Forms.Control In Me.PNLMAIN.Controls
@@ -390,6 +392,7 @@ Public Class CTRL_PNLBOOKPROMPTS
                                 If catPrmpt.HELP IsNot Nothing Then
                                     'Exportamos el Prompt seleccionado a una variable
                                     Help = catPrmpt.HELP
+                                    selValue = String.Empty
 
                                     If Help.CAMPO1.Trim() <> String.Empty AndAlso Help.TABNOM.Trim <> String.Empty Then
                                         sqlAuxPromptInfo = "SELECT " & Help.CAMPO1 & " " & IIf(Help.CAMPO2.Trim <> String.Empty, "," & Help.CAMPO2 & " ", String.Empty) & _

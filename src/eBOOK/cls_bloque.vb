@@ -389,6 +389,7 @@ Namespace eBook
                 Dim sqlSt As String = "SELECT * FROM BLOCK WHERE BLOCK.CVE_BLOQ=" & _CVE_BLOQ
                 Dim con As SqlClient.SqlConnection
                 con = New SqlClient.SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+                Using con
                 con.Open()
 
                 Dim cmd As New SqlClient.SqlCommand
@@ -398,6 +399,7 @@ Namespace eBook
                 cmd.CommandText = sqlSt
                 Dim da As New SqlClient.SqlDataAdapter(cmd)
                 da.Fill(dtTEMP)
+                End Using
 
                 If dtTEMP.Rows.Count > 0 Then
                     With dtTEMP.Rows(0)
@@ -736,6 +738,7 @@ Namespace eBook
                 Dim sqlSt As String = "INSERT BLOCK (DES_BLOQ,DES_BLOQ1,CVE_DOC,FHA_CREA,FOL_INIT,FOL_ACT,ESTATUS,ULT_PASW,ULT_ACC,REPORTE,BLQXMES,REPBLQ,PROOPC,PAROPC,PROOBG,PAROBG,BOOKVIRTUAL,AREAT,INTERNO,CTLEXCEL,partialName1,partialName2,partialName3,partialName4,partialName5,List_id1,List_id2,folder) VALUES (@DES_BLOQ,@DES_BLOQ,@CVE_DOC,GETDATE(),@FOL_INIT,@FOL_ACT,@ESTATUS,@ULT_PASW,GETDATE(),@REPORTE,@BLQXMES,@REPBLQ,@PROOPC,@PAROPC,@PROOBG,@PAROBG,@BOOKVIRTUAL,@AREAT,@INTERNO,@CTLEXCEL,@partialName1,@partialName2,@partialName3,@partialName4,@partialName5,@List_id1,@List_id2,@folder); SELECT @@IDENTITY"
                 Dim con As SqlClient.SqlConnection
                 con = New SqlClient.SqlConnection([GLOBAL].CONFIG.CONN_STRING_BOOK)
+                Using con
                 con.Open()
 
                 Dim cmd As New SqlClient.SqlCommand
@@ -770,6 +773,7 @@ Namespace eBook
                     .AddWithValue("@folder", If(_folder, String.Empty))
                 End With
                 Return CInt(cmd.ExecuteScalar())
+                End Using
             End If
 
         Catch ex As Exception
@@ -912,7 +916,7 @@ Namespace eBook
                 For Each ctrlFil As CTRL_SELFILTRO In forma.pnlAreaTrabajo.Controls
 
                     If ctrlFil.tipoCampo = "DATE" OrElse ctrlFil.tipoCampo = "DATETIME" Then
-                        sqlCoreT = Replace(sqlCoreT, ctrlFil.nomFiltro.Trim.ToUpper, ctrlFil.dtpFiltro.Value)
+                        sqlCoreT = Replace(sqlCoreT, ctrlFil.nomFiltro.Trim.ToUpper, "'" & ctrlFil.dtpFiltro.Value.ToString("yyyyMMdd", System.Globalization.CultureInfo.InvariantCulture) & "'")
                     ElseIf ctrlFil.tipoCampo = "CHAR" OrElse ctrlFil.tipoCampo = "TEXT" Then
                         sqlCoreT = Replace(sqlCoreT, ctrlFil.nomFiltro.Trim.ToUpper, "'" & ctrlFil.txtFiltro.Text.Trim.Replace("'", "''") & "'")
                     Else
@@ -1005,6 +1009,7 @@ Namespace eBook
         Catch ex As Exception
             MessageBox.Show("refreshWorkSpace Error : " & ex.TargetSite.Name & vbCrLf & ex.Message & vbCrLf + ex.StackTrace, "Error", MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
+            If cmd IsNot Nothing Then cmd.Connection.Dispose()
             Application.DoEvents()
         End Try
     End Sub
