@@ -161,6 +161,16 @@ Public Class BookTests
                                                     End Sub)
         Assert.Equal({"PERA"}, Col("SELECT ITEM FROM W71_ENC"))
         Assert.Equal({"3", "kiwi"}, Col("SELECT Valor FROM DOC_VIEWS WHERE CVE_DOC = 70501 ORDER BY ID"))
+
+        ' a date filter goes into the query as a quoted date
+        db.Run("INSERT INTO DOC_VIEWS (CVE_DOC, Nombre, Descripcion, Tipo) VALUES (70501, 'Desde', 'Desde', 'DATETIME');" &
+               "UPDATE BLOCK SET SQLBASE = REPLACE(SQLBASE, 'SKIPITEM', 'SKIPITEM AND S.ITEM <> DESDE') WHERE field_no = 70501")
+        d = Dialogs.Run(Sub() b.refreshWorkSpace(), Sub(f)
+                                                        Type(f, "1", "kiwi")
+                                                        Click(f, "btnAceptar")
+                                                    End Sub)
+        Assert.Empty(d.Messages)
+        Assert.Equal({"PERA", "UVA"}, Col("SELECT ITEM FROM W71_ENC ORDER BY ITEM"))
     End Sub
 
     <Fact>
