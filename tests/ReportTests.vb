@@ -219,6 +219,24 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub PromptMissingFromTheLookupTakesNoDescriptionFromThePromptBefore()
+        db.Run("INSERT INTO BLOCK (DES_BLOQ, TAB_ENC) VALUES ('RPT_PROMPT_BOOK2', '7302');" &
+               "INSERT INTO CFG_IMPORT_EXCEL_ENC (TemplateId, ListOrder, prompt, HelpId, NumSearch, TAB_ENC) VALUES (7302, 1, 'Proyecto', " & HelpId & ", 1, '1'), (7302, 2, 'Otro', " & HelpId & ", 2, '2')")
+        Dim id = NewReport("RPT_DLG_5", "SELECT 1 AS A")
+        db.Run("INSERT INTO CFG_REPORT_VARS_ENC (ReportId, PromptId, ListOrder, ID_BLOQUE_CTRL, IdBook, Prompt, [Default], prompt1, prompt2) " &
+               "SELECT " & id & ", 1, 1, 0, CVE_BLOQ, 'Proyecto', 0, 1, 1 FROM BLOCK WHERE DES_BLOQ = 'RPT_PROMPT_BOOK2'")
+        Dim rpt As New CLS_Reportes(id)
+        Dim frm As New frmInputReportQuestions(rpt, rpt.dtVariables()) With {.arg1 = "P2", .arg2 = "P7"}
+        ' The boxes are cleared before closing, so that the lookup check of the focused one lets the window go.
+        Dim d = Dialogs.Run(Sub() frm.ShowDialog(), Sub(f As Form)
+                                                         Array.ForEach(f.Controls.Find("textbox", True), Sub(b) b.Text = "")
+                                                         f.Close()
+                                                     End Sub)
+        Assert.Equal({"El valor no concuerda con ninguno en la tabla."}, d.Messages)
+        Assert.Equal("P2" & vbTab & "Proyecto dos, ", frm.CTRL_PNLBOOKPROMPTS.PROMPTSSELECTED)
+    End Sub
+
+    <Fact>
     Public Sub DialogNamesTheChainBookAboveItsPrompt()
         Dim rpt = DialogReport("RPT_DLG_3")
         rpt.Cadena = "NB-00" & promptBook
