@@ -103,20 +103,26 @@ Public Class TemplateTests
         Assert.Equal({"Couldn't found any filter with the selected Id."}, r.Messages)
     End Sub
 
+    ' The filter string, with the one asked value typed in its window and accepted.
+    Private Shared Function Answered(id As Integer, value As String) As String
+        Dim text As String = Nothing
+        Dialogs.Run(Sub() text = CLS_TEMPLATEFILTERS.getTemplateFilterString(id),
+                    Sub(f As Form)
+                        f.Controls.Find("txtFiltro", True).Single().Text = value
+                        CType(f.Controls.Find("Button1", True)(0), Button).PerformClick()
+                    End Sub)
+        Return text
+    End Function
+
     <Fact>
     Public Sub FilterStringAsksTheMarkedValues()
         Dim id = WriteFilter("Ask client", "", 0, "'_FILTRO_0', 'Y', 'Importe', 'Amount', 'NUMERIC', 'DE', '>', '100', 0",
                                                   "'_FILTRO_1', 'O', 'Cliente', 'Client', 'STRING', 'DE', '=', '', 1",
                                                   "'_FILTRO_2', 'Y', 'Cantidad', 'Qty', 'Int', 'DE', '>=', '5', 0")
-        Dim text As String = Nothing
-        Dialogs.Run(Sub() text = CLS_TEMPLATEFILTERS.getTemplateFilterString(id),
-                    Sub(f As Form)
-                        f.Controls.Find("txtFiltro", True).Single().Text = "ACME"
-                        CType(f.Controls.Find("Button1", True)(0), Button).PerformClick()
-                    End Sub)
-        Assert.Equal("Amount >'100' or Client ='ACME' AND Qty >= '5'", text)
+        Assert.Equal("Amount >'100' or Client ='ACME' AND Qty >= '5'", Answered(id, "ACME"))
         Dim params As New ArrayList From {"ZETA"}
         Assert.Equal("Amount >'100' or Client ='ZETA' AND Qty >= '5'", CLS_TEMPLATEFILTERS.getTemplateFilterString(id, params))
+        Dim text As String = Nothing
         Dialogs.Run(Sub() text = CLS_TEMPLATEFILTERS.getTemplateFilterString(id, Nothing),
                     Sub(f As Form) CType(f.Controls.Find("btnCancelar", True)(0), Button).PerformClick())
         Assert.Equal("", text)
@@ -125,22 +131,11 @@ Public Class TemplateTests
     <Fact>
     Public Sub EditedFilterTextTakesTheAnswersInItsPlaceholders()
         Dim id = WriteFilter("Edited text", "Client = _FILTRO_1 AND Amount > 5", 1, "'_FILTRO_1', 'Y', 'Cliente', 'Client', 'STRING', 'DE', '=', '', 1")
-        Dim text As String = Nothing
-        Dialogs.Run(Sub() text = CLS_TEMPLATEFILTERS.getTemplateFilterString(id),
-                    Sub(f As Form)
-                        f.Controls.Find("txtFiltro", True).Single().Text = "O'Hara"
-                        CType(f.Controls.Find("Button1", True)(0), Button).PerformClick()
-                    End Sub)
-        Assert.Equal("Client = 'O''Hara' AND Amount > 5", text)
+        Assert.Equal("Client = 'O''Hara' AND Amount > 5", Answered(id, "O'Hara"))
         Assert.Equal("Client = 'O''Hara' AND Amount > 5", CLS_TEMPLATEFILTERS.getTemplateFilterString(id, New ArrayList From {"O'Hara"}))
         ' A field of another type gets its typed value quoted too.
         Dim qty = WriteFilter("Edited qty", "Qty > _FILTRO_0", 1, "'_FILTRO_0', 'Y', 'Cantidad', 'Qty', 'Int', 'DE', '>', '', 1")
-        Dialogs.Run(Sub() text = CLS_TEMPLATEFILTERS.getTemplateFilterString(qty),
-                    Sub(f As Form)
-                        f.Controls.Find("txtFiltro", True).Single().Text = "5"
-                        CType(f.Controls.Find("Button1", True)(0), Button).PerformClick()
-                    End Sub)
-        Assert.Equal("Qty > '5'", text)
+        Assert.Equal("Qty > '5'", Answered(qty, "5"))
         ' Nothing asked: the saved text as it is.
         Dim plain = WriteFilter("Edited fixed", "Amount > 7", 1, "'_FILTRO_0', 'Y', 'Importe', 'Amount', 'NUMERIC', 'DE', '>', '7', 0")
         Assert.Equal("Amount > 7", CLS_TEMPLATEFILTERS.getTemplateFilterString(plain))
